@@ -1,0 +1,56 @@
+Partial Class frmLorlaroRozliczeniaPaliwa
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ButtonOpenFile As Button
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents ButtonCancel As Button
+    Friend WithEvents WydanieButtonSave As Button
+    Friend WithEvents Label5 As Label
+    Friend WithEvents ToolStripData As ToolStrip
+    Friend WithEvents ToolStripButton1 As ToolStripDropDownButton
+    Friend WithEvents PobierzZamowieniaOptimaToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripButton2 As ToolStripDropDownButton
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents DoPlikuCsvToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents DoPlikuXmlToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents DoPliToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents OpenToolStripButton As ToolStripButton
+    Friend WithEvents SaveToolStripButton As ToolStripButton
+    Friend WithEvents toolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents ToolStripSettings As ToolStripButton
+    Friend WithEvents WydanieComboKierowcy As ComboBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents WydanieDateStart As DateTimePicker
+    Friend WithEvents WydanieDateEnd As DateTimePicker
+    Friend WithEvents Label2 As Label
+    Friend WithEvents BackgroundWorkerOptima As System.ComponentModel.BackgroundWorker
+    Friend WithEvents Label1 As Label
+    Friend WithEvents WydanieDataWystawienia As DateTimePicker
+    Friend WithEvents Label8 As Label
+    Friend WithEvents WydanieComboBoxAuta As ComboBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents WydanieComboBoxNaczepa As ComboBox
+    Friend WithEvents PobierzZapisyRozliczenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Label16 As Label
+    Friend WithEvents TextBoxLicznikRoznica As TextBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents TextBoxLicznikKoniec As TextBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents TextBoxLicznikStart As TextBox
+    Friend WithEvents WydanieDgPozycje As DataGridView
+    Friend WithEvents WydanieDgOptimaZamowienia As DataGridView
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents WydanieButtonPobierzPozycjeZamowien As Button
+    Friend WithEvents RodzajWydania As DataGridViewComboBoxColumn
+    Friend WithEvents Ilosc As DataGridViewTextBoxColumn
+    Friend WithEvents Towar As DataGridViewComboBoxColumn
+    Friend WithEvents TowarId As DataGridViewTextBoxColumn
+    Friend WithEvents Uwagi As DataGridViewTextBoxColumn
+    Friend WithEvents ButtonPozycjeWyczysc As Button
+    Friend WithEvents Label11 As Label
+    Friend WithEvents TextBoxLicznikDostawyOdZerowania As TextBox
+    Friend WithEvents Label9 As Label
+End Class
