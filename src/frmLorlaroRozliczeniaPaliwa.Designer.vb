@@ -303,7 +303,6 @@ Partial Class frmLorlaroRozliczeniaPaliwa
         Me.WydanieDateEnd.Font = New System.Drawing.Font("Calibri Light", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.WydanieDateEnd.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
         Me.WydanieDateEnd.Location = New System.Drawing.Point(123, 22)
-        Me.WydanieDateEnd.MaxDate = New Date(2026, 7, 13, 0, 0, 0, 0)
         Me.WydanieDateEnd.Name = "WydanieDateEnd"
         Me.WydanieDateEnd.Size = New System.Drawing.Size(92, 21)
         Me.WydanieDateEnd.TabIndex = 1
@@ -336,7 +335,6 @@ Partial Class frmLorlaroRozliczeniaPaliwa
         Me.WydanieDateStart.Font = New System.Drawing.Font("Calibri Light", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.WydanieDateStart.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
         Me.WydanieDateStart.Location = New System.Drawing.Point(9, 22)
-        Me.WydanieDateStart.MaxDate = New Date(2025, 9, 23, 0, 0, 0, 0)
         Me.WydanieDateStart.Name = "WydanieDateStart"
         Me.WydanieDateStart.Size = New System.Drawing.Size(104, 21)
         Me.WydanieDateStart.TabIndex = 0
