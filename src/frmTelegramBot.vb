@@ -424,7 +424,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     Dim ff As String = UpdateRow.Message.Photo(photon).FileId
                                     Dim ff2 As String = MyBotDrivers.Bot.GetFile(ff).FilePath
                                     Dim wdn As New xenix.net.wget.WebFileDownloader
-                                    wdn.DownloadFile("https://api.telegram.org/file/bot<TELEGRAM_BOT_TOKEN>/" & ff2, My.Application.Info.DirectoryPath & "\" & UpdateRow.Message.Chat.Id.ToString & "_" & ff2.Replace("/", "_"))
+                                    wdn.DownloadFile(My.Settings.TelegramBotApiUrl & "/file/bot" & My.Settings.TelegramBotToken & "/" & ff2, My.Application.Info.DirectoryPath & "\" & UpdateRow.Message.Chat.Id.ToString & "_" & ff2.Replace("/", "_"))
                                     wdn = Nothing
                                     System.Diagnostics.Debug.WriteLine("DEBUG_TG_MESSAGE_PHOTO_URL:" & ff2)
                                 End If
@@ -1136,6 +1136,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
         Dim arr As InlineKeyboardButton()() = New InlineKeyboardButton(buttonCount - 1)() {}
 
         For i As Integer = 0 To arr.Length - 1
+            arr(i) = buttonList.Skip(i * columns).Take(columns).Select(Function(b) InlineButtonBuilder.SetCallbackData(b.Key, b.Value)).ToArray()
         Next
 
 
@@ -1532,6 +1533,7 @@ StartFilter:
     Private Shared Async Function StartChatGPT(ByVal Question As String, ByVal ChatId As String) As Task
         Dim APIKey As New OpenAI_API.APIAuthentication(My.Settings.ChatGPT_API)
         Dim api As New OpenAI_API.OpenAIAPI(APIKey)
+        api.ApiUrlFormat = My.Settings.ChatGPT_ApiUrl
 
 
         Dim chat As Conversation = api.Chat.CreateConversation()
