@@ -5,13 +5,14 @@ Namespace xenix.sql
     Public Class SQLServerConnectionDialog
         Inherits Form
 
-        Friend ReadOnly txtServer As New TextBox
-        Friend ReadOnly txtDatabase As New TextBox
-        Friend ReadOnly txtUser As New TextBox
-        Friend ReadOnly txtPassword As New TextBox With {.UseSystemPasswordChar = True}
-        Friend ReadOnly ButtonOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
-        Friend ReadOnly ButtonCancel As New Button With {.Text = "Anuluj", .DialogResult = DialogResult.Cancel}
-        Private _builder As New System.Data.Common.DbConnectionStringBuilder
+        Private ReadOnly txtServer As New TextBox
+        Private ReadOnly txtDatabase As New TextBox
+        Private ReadOnly txtUser As New TextBox
+        Private ReadOnly txtPassword As New TextBox With {.UseSystemPasswordChar = True}
+        Private ReadOnly ButtonOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
+        Private ReadOnly ButtonCancel As New Button With {.Text = "Anuluj", .DialogResult = DialogResult.Cancel}
+        ''' <summary>The keys of the string as given, in their order and spelling.</summary>
+        Private _parts As New List(Of KeyValuePair(Of String, String))
 
         Public Sub New()
             Text = "Połączenie z serwerem SQL"
@@ -38,10 +39,11 @@ Namespace xenix.sql
                 SetKey("Initial Catalog", txtDatabase.Text)
                 SetKey("User Id", txtUser.Text)
                 SetKey("Password", txtPassword.Text)
-                Return _builder.ConnectionString
+                Return String.Join(";", _parts.Select(Function(p) p.Key & "=" & p.Value))
             End Get
             Set(value As String)
-                _builder = New System.Data.Common.DbConnectionStringBuilder With {.ConnectionString = value}
+                _parts = value.Split({";"c}, StringSplitOptions.RemoveEmptyEntries).Where(Function(p) p.Contains("=")).
+                    Select(Function(p) New KeyValuePair(Of String, String)(p.Substring(0, p.IndexOf("=")).Trim(), p.Substring(p.IndexOf("=") + 1).Trim())).ToList()
                 txtServer.Text = GetKey("Data Source")
                 txtDatabase.Text = GetKey("Initial Catalog")
                 txtUser.Text = GetKey("User Id")
@@ -49,16 +51,24 @@ Namespace xenix.sql
             End Set
         End Property
 
-        Private Function GetKey(key As String) As String
-            Dim value As Object = Nothing
-            Return If(_builder.TryGetValue(key, value), value.ToString(), "")
+        Private Function IndexOfKey(key As String) As Integer
+            Return _parts.FindIndex(Function(p) String.Equals(p.Key, key, StringComparison.OrdinalIgnoreCase))
         End Function
 
+        Private Function GetKey(key As String) As String
+            Dim i As Integer = IndexOfKey(key)
+            Return If(i < 0, "", _parts(i).Value)
+        End Function
+
+        ''' <summary>Replaces the key's value where it stands, adds a missing key at the end, drops an emptied one.</summary>
         Private Sub SetKey(key As String, value As String)
-            If value.Length > 0 Then
-                _builder(key) = value
-            Else
-                _builder.Remove(key)
+            Dim i As Integer = IndexOfKey(key)
+            If i >= 0 AndAlso value.Length = 0 Then
+                _parts.RemoveAt(i)
+            ElseIf i >= 0 Then
+                _parts(i) = New KeyValuePair(Of String, String)(_parts(i).Key, value)
+            ElseIf value.Length > 0 Then
+                _parts.Add(New KeyValuePair(Of String, String)(key, value))
             End If
         End Sub
     End Class
