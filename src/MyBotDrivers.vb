@@ -1,8 +1,8 @@
 Imports Telegram.BotAPI
-Imports Telegram.BotAPI.GettingUpdates
 
 ''' <summary>
-''' Bot kierowcow: wspolny klient Bot API z ustawien (token i adres serwera)
+''' Bot kierowcow: wspolny klient Bot API z ustawien (token i adres serwera); OnUpdate z klasy
+''' bazowej, bo na aktualizacje odpowiada petla w frmTelegramBot
 ''' </summary>
 Public Class MyBotDrivers
     Inherits TelegramBotBase
@@ -22,11 +22,4 @@ Public Class MyBotDrivers
             Return client
         End Get
     End Property
-
-    ''' <summary>
-    ''' Na aktualizacje odpowiada petla w frmTelegramBot, tu nic wiecej
-    ''' </summary>
-    Public Overrides Sub OnUpdate(update As Update)
-        MyBase.OnUpdate(update)
-    End Sub
 End Class
