@@ -99,10 +99,10 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 
         Next
 
-        ' Orders whose number is red (already on a saved card) start unchecked, and all others
-        ' start checked. Rebinding resets every checkbox this way.
+        ' Orders already on a saved card (their number is shown red) start unchecked, and all
+        ' others start checked. Rebinding resets every checkbox this way.
         For Each vRow As DataGridViewRow In WydanieDgOptimaZamowienia.Rows
-            If vRow.Cells("TRN_Numerpelny").Style.ForeColor = Color.Red Then
+            If tmpListZamowienia.Contains(vRow.Cells("TRN_Numerpelny").Value.ToString) Then
                 vRow.Cells("select").Value = False
             Else
                 vRow.Cells("select").Value = True
@@ -647,7 +647,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     End Sub
 
     Private Sub WydanieDgOptimaZamowienia_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles WydanieDgOptimaZamowienia.CellFormatting
-        If e.ColumnIndex = WydanieDgOptimaZamowienia.Columns("TRN_Numerpelny").Index Then
+        If WydanieDgOptimaZamowienia.Columns(e.ColumnIndex).Name = "TRN_Numerpelny" Then
             Dim tmpZamowienie As String = WydanieDgOptimaZamowienia.Item(e.ColumnIndex, e.RowIndex).Value
 
             ' tmpListZamowienia holds order numbers already settled. Red here is what later
