@@ -120,7 +120,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     ''' Same column rules as the preview grid. This runs on every rebind, so header and visibility
     ''' changes made elsewhere are overwritten.
     ''' </summary>
-    Private Sub InDataGridPrzyjeciaPz_DataSourceChanged(sender As Object, e As EventArgs) Handles InDataGridPrzyjeciaPz.DataSourceChanged
+    Private Sub InDataGridPrzyjeciaPz_DataSourceChanged(sender As Object, e As EventArgs) Handles InDataGridPrzyjeciaPz.DataSourceChanged, InDataGridPrzyjeciaPz.DataBindingComplete
         For col As Integer = 0 To InDataGridPrzyjeciaPz.Columns.Count - 1
 
             Dim colName = String.Empty
