@@ -503,6 +503,7 @@ Partial Class frmLorlaroRozliczeniaPaliwa
         Me.WydanieDgOptimaZamowienia.BackgroundColor = System.Drawing.Color.White
         Me.WydanieDgOptimaZamowienia.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.WydanieDgOptimaZamowienia.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.WydanieDgOptimaZamowienia.ContextMenuStrip = Me.ContextMenuStripDgPrzyjecia
         Me.WydanieDgOptimaZamowienia.Dock = System.Windows.Forms.DockStyle.Fill
         Me.WydanieDgOptimaZamowienia.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
         Me.WydanieDgOptimaZamowienia.Location = New System.Drawing.Point(0, 0)
