@@ -666,8 +666,8 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         Dim clmnName As String = "TrN_TrNId"
 
 
-        ' The preview query is skipped while the item tab is open.
-        If TabControlWydaniePozycje.SelectedTab.Name = "TabPageWydaniePozycje" Then
+        ' The preview query is skipped while the item tab is open and while the window is disposed.
+        If Disposing OrElse TabControlWydaniePozycje.SelectedTab.Name = "TabPageWydaniePozycje" Then
             Exit Sub
         End If
 
