@@ -162,4 +162,9 @@ Public Class PetroItem
     Public Property Value1 As Integer
     Public Property Value2 As Integer
 
+    ' The grid's combo cells show and store this text (Mono ignores their DisplayMember).
+    Public Overrides Function ToString() As String
+        Return Text
+    End Function
+
 End Class
