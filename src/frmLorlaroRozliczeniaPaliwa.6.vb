@@ -318,8 +318,10 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 
         WydanieKartaZapisz()
 
-        ' Reloading settled orders makes the orders just saved appear red.
+        ' Reloading settled orders and binding the driver's orders again makes the orders just
+        ' saved appear red and unticked.
         PobierzZrealizowaneZamowienia()
+        DataGridZamowieniaOptima(WydanieComboKierowcy.Text)
 
         PobierzWydaniaDoDataGrid()
 

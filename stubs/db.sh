@@ -12,11 +12,11 @@ set -e
 REPO="$(cd "$(dirname "$0")/.." && pwd)"
 RESET=0
 if [ "$1" = "--reset" ]; then RESET=1; shift; fi
-BIN="${1:-$REPO/src/bin/Debug/net48}"
+BIN="$(cd "${1:-$REPO/src/bin/Debug/net48}" && pwd)"
 PGBIN=/usr/lib/postgresql/15/bin
 PORT=5432
 DATA="${PGDATA:-$REPO/.pgdata}"
-as_pg() { runuser -u postgres -- "$@"; }
+as_pg() { (cd / && runuser -u postgres -- "$@"); }
 
 mkdir -p "$DATA"
 chown postgres:postgres "$DATA" 2>/dev/null || true
