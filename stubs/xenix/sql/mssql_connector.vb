@@ -3,7 +3,6 @@
 ' T-SQL constructs the program's queries use into PostgreSQL; stubs/sql/compat.sql defines the
 ' rest (text +, LEN, SPACE, nvarchar, datetime).
 Imports System.Text.RegularExpressions
-Imports System.Threading
 Imports Npgsql
 
 Namespace xenix.sql
