@@ -363,7 +363,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
         If My.Settings.TelegramBotSendFirstInfo = True Then
 
             For Each MyRow As DataRow In Me.tmpDtTelegramUsers.Rows
-                Dim ChatId As String = MyRow.Item("telegramChatId")
+                Dim ChatId As String = MyRow.Item("telegramChatId").ToString
                 Dim User As String = MyRow.Item("name").ToString
 
                 Dim BotMsg As String = $"Poprawnie, dołączono {MyRow.Item("name").ToString}!"
@@ -1117,7 +1117,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
     Private Function TelegramGetUserChatId(ByVal ChatId As String) As String
         For Each dr As DataRow In Me.tmpDtTelegramUsers.Rows
-            If dr.Item("telegramChatId") = ChatId Then
+            If dr.Item("telegramChatId").ToString = ChatId Then
                 Return dr.Item("name")
             End If
         Next
