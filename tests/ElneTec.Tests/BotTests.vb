@@ -113,8 +113,8 @@ Public Class BotConsoleTests
             Assert.Equal(stored.Rows(0)("uid").ToString(), shown.Cells("uid").Value.ToString())
 
             grid.ClearSelection()
-            ' none selected: a message ("Wybierz uzytkownika do usuniecia"), nothing removed
-            Assert.Single(Answering(Sub() w.ToolStripButtonRemoveUser.PerformClick(), Press("OK")))
+            ' none selected: a message, nothing removed
+            Assert.Equal({"Wybierz uzytkownika do usuniecia"}, Answering(Sub() w.ToolStripButtonRemoveUser.PerformClick(), Press("OK")))
             Assert.Equal(1, bot.Db.querryDataTable("SELECT uid FROM TelegramUsers WHERE telegramChatId = '7002'").Rows.Count)
             shown.Selected = True
             Answering(Sub() w.ToolStripButtonRemoveUser.PerformClick(), Press("Yes"))

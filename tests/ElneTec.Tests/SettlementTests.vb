@@ -91,19 +91,6 @@ Public Class SettlementTests
         g.EndEdit()
     End Sub
 
-    ''' <summary>
-    ''' Runs the action, answering each message box it shows with the button; returns their messages
-    ''' (Mono draws a message box's text itself, so it is read from the box).
-    ''' </summary>
-    Private Shared Function Messages(action As Action, button As String) As List(Of String)
-        Dim said As New List(Of String)
-        Answering(action, Sub(f)
-                              said.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)))
-                              Press(button)(f)
-                          End Sub)
-        Return said
-    End Function
-
     Private Shared Function Scalar(db As xenix.sql.mssql_connector, sql As String) As Object
         Dim t = db.querryDataTable(sql)
         Return If(t.Rows.Count > 0, t.Rows(0)(0), Nothing)
@@ -371,7 +358,7 @@ Public Class SettlementTests
                 Assert.Contains(second, CardIds(w))
 
                 SelectCard(w, second)
-                Dim asked = Messages(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), "Yes")
+                Dim asked = Answering(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), Press("Yes"))
                 Assert.Equal({"Czy usunac karte " & second & " ?"}, asked)
                 Assert.Equal(0L, CLng(Scalar(Rozliczenia, "SELECT COUNT(*) FROM Karta WHERE id = " & second)))
                 Assert.Equal({first}, CardIds(w).Where(Function(i) i > before))
@@ -482,7 +469,7 @@ Public Class SettlementTests
                 w.TextBoxLicznikKoniec.Text = "12400"
                 w.WydanieNowaKartaBtn.PerformClick()
                 Dim id = LastCard()
-                Dim shown = Messages(Sub() Key(w, Keys.F6), "OK")
+                Dim shown = Answering(Sub() Key(w, Keys.F6), Press("OK"))
                 Assert.Equal(2, shown.Count)
                 Assert.Equal("Zamówienie " & RO(4) & " nie posiada pozycji.", shown(0))
                 Assert.Contains("abc", shown(1))
@@ -507,9 +494,9 @@ Public Class SettlementTests
                 w.TabControl1.SelectedTab = w.TabPage3
                 Pump(50)
                 w.dgKartyWydan.ClearSelection()
-                Assert.Equal({"Wybierz karte do usuniecia"}, Messages(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), "OK"))
+                Assert.Equal({"Wybierz karte do usuniecia"}, Answering(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), Press("OK")))
                 SelectCard(w, id)
-                Messages(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), "No")
+                Answering(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), Press("No"))
                 Assert.Equal(1L, CLng(Scalar(Rozliczenia, "SELECT COUNT(*) FROM Karta WHERE id = " & id)))
                 Assert.Contains(id, CardIds(w))
             End Using

@@ -37,7 +37,9 @@ Public Module Ui
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                     If Not known.Contains(f) AndAlso f.Visible Then
                         known.Add(f)
-                        shown.Add(String.Join(" ", AllControls(f).Select(Function(c) c.Text)) & " " & f.Text)
+                        ' Mono draws a message box's text itself: it is read from the box.
+                        Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        shown.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                         answer(f)
                     End If
                 Next
