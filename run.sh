@@ -15,12 +15,16 @@ command -v xvfb-run >/dev/null || need+=(xvfb xauth)
 if [ ${#need[@]} -gt 0 ]; then
     apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q "${need[@]}" >/dev/null
 fi
+locale -a | grep -qx pl_PL.utf8 || localedef -i pl_PL -f UTF-8 pl_PL.UTF-8
 
 dotnet build tests/ElneTec.Tests/ElneTec.Tests.vbproj -nologo -v q
 dotnet build stubs/StandInServer/StandInServer.vbproj -nologo -v q
 bash stubs/db.sh "$BIN"
 
 export MONO_IOMAP=all
+# the program runs on Polish Windows: Mono takes its culture (pl-PL) from LANG
+unset LC_ALL
+export LANG=pl_PL.UTF-8
 x() { if [ -n "${DISPLAY:-}" ]; then "$@"; else xvfb-run -a -s "-screen 0 1400x900x24" "$@"; fi; }
 
 case "${1:-test}" in

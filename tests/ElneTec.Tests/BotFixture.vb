@@ -1,4 +1,3 @@
-Imports System.Globalization
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
@@ -7,8 +6,7 @@ Imports Newtonsoft.Json.Linq
 
 ''' <summary>
 ''' The bot console as the program opens it, with its bot and ChatGPT pointed at a stand-in server
-''' on a free port of 127.0.0.1, a bot user (chat 7001, driver Jan Kowalski) and the drivers'
-''' culture. Dispose stops the bot, closes the console and puts everything back.
+''' on a free port of 127.0.0.1 and a bot user (chat 7001, driver Jan Kowalski). Dispose stops the bot, closes the console and puts everything back.
 ''' </summary>
 Public Class BotConsole
     Implements IDisposable
@@ -19,7 +17,6 @@ Public Class BotConsole
     Private Shared ReadOnly Settings As ElneTec.My.MySettings = ElneTec.My.MySettings.Default
     Private ReadOnly Saved As New Dictionary(Of String, Object)
     Private ReadOnly SavedContext As SynchronizationContext = SynchronizationContext.Current
-    Private ReadOnly SavedCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
     Public ReadOnly Db As New xenix.sql.mssql_connector(Settings.ConnectionStringRozliczenia)
     Public ReadOnly Server As New StandInServer()
     Public Window As frmTelegramBot
@@ -44,10 +41,6 @@ Public Class BotConsole
         Settings.ChatGPT_API = "test"
         Settings.ChatGPT_ApiUrl = "http://127.0.0.1:" & port & "/{0}/{1}"
         Settings.TelegramBotSendFirstInfo = False
-        ' the program runs on the drivers' Polish Windows
-        Dim polish As New CultureInfo("pl-PL")
-        Thread.CurrentThread.CurrentCulture = polish
-        CultureInfo.DefaultThreadCurrentCulture = polish
         WindowsFormsSynchronizationContext.AutoInstall = False
         SynchronizationContext.SetSynchronizationContext(New ThisThread())
         Db.querryOnly("INSERT INTO TelegramUsers (name, telegramChatId) VALUES ('Jan Kowalski', '7001')")
@@ -193,8 +186,6 @@ Public Class BotConsole
                 Settings(p.Key) = p.Value
             Next
             Server.Stop()
-            CultureInfo.DefaultThreadCurrentCulture = Nothing
-            Thread.CurrentThread.CurrentCulture = SavedCulture
             SynchronizationContext.SetSynchronizationContext(SavedContext)
             WindowsFormsSynchronizationContext.AutoInstall = True
         End Try

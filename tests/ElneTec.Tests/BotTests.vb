@@ -166,7 +166,7 @@ Public Class BotChatTests
     <Fact>
     Public Sub DeliveryFillsARowOfTheBuffer()
         Using bot As New BotConsole()
-            Dim calls = bot.Post(Presses(Driver, "/finish=7001|Jan Kowalski|" & Order(1)), Says(Driver, "1200"), Says(Driver, "500"))
+            Dim calls = bot.Post(Presses(Driver, "/finish=7001|Jan Kowalski|" & Order(1)), Says(Driver, "1450,5"), Says(Driver, "150,50"))
             Dim asks = calls.Where(Function(c) c.StartsWith("sendMessage ")).ToList()
             Assert.Equal(3, asks.Count)
             Assert.StartsWith("Ile wylałeś litrów " & vbCrLf & "Olej napędowy" & vbCrLf & "u STACJA-ZIELONKA ?", Args(asks(0)).Value(Of String)("text"))
@@ -176,8 +176,8 @@ Public Class BotChatTests
             Assert.Equal("Dziekuje... Do zobaczenia przy następnym zamówieniu...", Args(asks(2)).Value(Of String)("text"))
 
             Dim row = bot.Deliveries().Single()
-            Assert.Equal(New Object() {"7001", "Jan Kowalski", Order(1), "STACJA-ZIELONKA", "optima", "80 %"}, New Object() {row("chatid"), row("user"), row("zam"), row("dest"), row("type"), row("valid2")})
-            Assert.Equal(New Object() {1200D, 500D, 1500D, 10000D}, New Object() {row("value1"), row("value2"), CDec(row("valid1")), CDec(row("valid3"))})
+            Assert.Equal(New Object() {"7001", "Jan Kowalski", Order(1), "STACJA-ZIELONKA", "optima", "97 %"}, New Object() {row("chatid"), row("user"), row("zam"), row("dest"), row("type"), row("valid2")})
+            Assert.Equal(New Object() {1450.5D, 150.5D, 1500D, 10000D}, New Object() {row("value1"), row("value2"), CDec(row("valid1")), CDec(row("valid3"))})
         End Using
     End Sub
 
