@@ -74,6 +74,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         PobierzNaczepyComboBox()
         PrzygotujWydaniePozycjeZamowienia()
 
+        PobierzZrealizowaneZamowienia()
         PobierzZamowieniaOptima()
         DataGridZamowieniaOptima("")
 
@@ -88,7 +89,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 
         Me.Activate()
 
-        PobierzZrealizowaneZamowienia()
         PobierzWydaniaDoDataGrid()
         PrzygotujPrzyjeciePozycje()
 

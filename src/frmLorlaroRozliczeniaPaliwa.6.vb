@@ -141,6 +141,11 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         End If
     End Sub
 
+    Private Sub WydanieDgOptimaZamowienia_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles WydanieDgOptimaZamowienia.CellBeginEdit
+        ' The grid is edited by code only (EditProgrammatically); Mono begins an edit on a typed key all the same.
+        e.Cancel = True
+    End Sub
+
     Private Sub dWydanieDgOptimaZamowienia_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles WydanieDgOptimaZamowienia.CellValueChanged
         If WydanieDgOptimaZamowienia.Columns(e.ColumnIndex).Name = "select" Then
             dgOptimaZamowienia_Cell_Event(e.RowIndex)

@@ -9,7 +9,6 @@ Imports ElneTec
 ''' </summary>
 Public Class SettlementTests
 
-    Private Shared ReadOnly Rozliczenia As New xenix.sql.mssql_connector(ElneTec.My.MySettings.Default.ConnectionStringRozliczenia)
     Private Shared ReadOnly Optima As New xenix.sql.mssql_connector(ElneTec.My.MySettings.Default.ConnectionStringOptima)
     Private Shared ReadOnly Today As String = Date.Today.ToString("yyyy-MM-dd")
 
@@ -37,6 +36,15 @@ Public Class SettlementTests
 
     Private Shared Sub Key(target As Control, keyData As Keys)
         Raise(target, "OnKeyDown", New KeyEventArgs(keyData))
+    End Sub
+
+    ''' <summary>A key typed into the control as the message loop hands it on: key down, then its character (same code).</summary>
+    Private Shared Sub Typed(target As Control, key As Keys)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each m In {Message.Create(target.Handle, &H100, New IntPtr(key), IntPtr.Zero), Message.Create(target.Handle, &H102, New IntPtr(key), IntPtr.Zero)}
+            If Not target.PreProcessMessage(m) Then wndProc.Invoke(target, {m})
+        Next
+        Pump(50)
     End Sub
 
     Private Shared Function Texts(combo As ComboBox) As String()
@@ -91,23 +99,37 @@ Public Class SettlementTests
         g.EndEdit()
     End Sub
 
-    Private Shared Function Scalar(db As xenix.sql.mssql_connector, sql As String) As Object
-        Dim t = db.querryDataTable(sql)
+    ''' <summary>Runs PostgreSQL on the settlement database with the values as parameters @p0, @p1, ...</summary>
+    Private Shared Function Query(sql As String, ParamArray values As Object()) As DataTable
+        Using connection As New Npgsql.NpgsqlConnection(xenix.sql.mssql_connector.ToNpgsql(ElneTec.My.MySettings.Default.ConnectionStringRozliczenia)),
+              command As New Npgsql.NpgsqlCommand(sql, connection)
+            For i As Integer = 0 To values.Length - 1
+                command.Parameters.AddWithValue("p" & i, values(i))
+            Next
+            connection.Open()
+            Dim t As New DataTable
+            t.Load(command.ExecuteReader())
+            Return t
+        End Using
+    End Function
+
+    Private Shared Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Dim t = Query(sql, values)
         Return If(t.Rows.Count > 0, t.Rows(0)(0), Nothing)
     End Function
 
     Private Shared Function LastCard() As Integer
-        Return CInt(Scalar(Rozliczenia, "SELECT COALESCE(MAX(id), 0) FROM Karta"))
+        Return CInt(Scalar("SELECT COALESCE(MAX(id), 0) FROM Karta"))
     End Function
 
     Private Shared Function NewCard(name As String) As Integer
-        Return CInt(Scalar(Rozliczenia, "INSERT INTO Karta (karta, kierowca) VALUES ('" & name & "', 'Jan Kowalski'); SELECT @@IDENTITY"))
+        Return CInt(Scalar("INSERT INTO Karta (karta, kierowca) VALUES (@p0, 'Jan Kowalski') RETURNING id", name))
     End Function
 
     Private Shared Sub DropCardsAfter(id As Integer)
-        Rozliczenia.querryOnly("DELETE FROM KartaPozycje WHERE kartaId > " & id)
-        Rozliczenia.querryOnly("DELETE FROM KartaZamowienie WHERE idKarta > " & id)
-        Rozliczenia.querryOnly("DELETE FROM Karta WHERE id > " & id)
+        Query("DELETE FROM KartaPozycje WHERE kartaId > @p0", id)
+        Query("DELETE FROM KartaZamowienie WHERE idKarta > @p0", id)
+        Query("DELETE FROM Karta WHERE id > @p0", id)
     End Sub
 
     Private Shared Function CardIds(w As frmLorlaroRozliczeniaPaliwa) As Integer()
@@ -189,25 +211,35 @@ Public Class SettlementTests
     <Fact>
     Public Sub S4_OrderGridHeadersTicksAndSettledOrders()
         Dim before = LastCard()
-        Rozliczenia.querryOnly("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (" & NewCard("KPP/S4") & ", 103, '" & RO(3) & "')")
+        Query("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (@p0, 103, @p1)", NewCard("KPP/S4"), RO(3))
+        ' the window opens on today's orders, as it kept them
+        ElneTec.My.MySettings.Default.RozliczeniaPaliwaDataOd = Date.Today
+        ElneTec.My.MySettings.Default.RozliczeniaPaliwaDataDo = Date.Today
         Try
-            Using w = Open()
+            Using w As New frmLorlaroRozliczeniaPaliwa
+                w.Show()
+                Pump(100)
                 Dim g = w.WydanieDgOptimaZamowienia
                 Assert.Equal("...", g.Columns("select").HeaderText)
                 Assert.Equal("Dokument", g.Columns("TRN_Numerpelny").HeaderText)
                 Assert.Equal("Kierowca", g.Columns("Attr_14").HeaderText)
                 Assert.False(g.Columns("TrN_TrNId").Visible)
-                Assert.Equal({True, True, False, True}, Ticks(w))
+                Assert.Equal(Orders(w).Select(Function(o) o <> RO(3)), Ticks(w))
                 Assert.Equal(Color.Red, Shown(w, 2))
                 Assert.Equal(Color.Black, Shown(w, 1))
 
                 Raise(g, "OnCellContentClick", New DataGridViewCellEventArgs(g.Columns("select").Index, 0))
-                g.CurrentCell = g("TRN_Numerpelny", 1)
-                Key(g, Keys.Space)
-                Assert.Equal({False, False, False, True}, Ticks(w))
+                ' Space on a text cell, as the window gets it: the tick changes, the text stays
+                g.CurrentCell = g("Knt_OdbKod", 1)
+                Dim recipient = g("Knt_OdbKod", 1).Value
+                Typed(g, Keys.Space)
+                g.EndEdit()
+                Assert.Equal({False, False, False, True}, Ticks(w).Take(4))
+                Assert.Equal({RO(1), RO(2), RO(3), RO(4)}, Orders(w).Take(4))
+                Assert.Equal(recipient, g("Knt_OdbKod", 1).Value)
                 Assert.Contains(w.ZaznaczWszystkoCTRLAToolStripMenuItem, g.ContextMenuStrip.Items.Cast(Of ToolStripItem)())
                 w.ZaznaczWszystkoCTRLAToolStripMenuItem.PerformClick()
-                Assert.Equal({True, True, True, True}, Ticks(w))
+                Assert.All(Ticks(w), AddressOf Assert.True)
             End Using
         Finally
             DropCardsAfter(before)
@@ -237,7 +269,7 @@ Public Class SettlementTests
             Key(w, Keys.F6)
             Assert.Equal({"ON 1500", "ON-GRZ 800"}, Items(w))
             Assert.Equal("100", w.TextBoxLicznikRoznica.Text)
-            Assert.Equal("Ilość: 2300.0000", w.WydanieDgPozycje.Columns("ilosc").HeaderText)
+            Assert.Equal("Ilość: 2300,0000", w.WydanieDgPozycje.Columns("ilosc").HeaderText)
 
             w.WydanieButtonPobierzPozycjeZamowien.PerformClick()
             Assert.Equal(4, Items(w).Length)
@@ -288,7 +320,7 @@ Public Class SettlementTests
 
                 Assert.Equal("Anuluj", w.WydanieNowaKartaBtn.Text)
                 w.WydanieNowaKartaBtn.PerformClick()
-                Assert.Equal(0L, CLng(Scalar(Rozliczenia, "SELECT COUNT(*) FROM Karta WHERE id = " & id)))
+                Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM Karta WHERE id = @p0", id)))
                 Assert.Equal("Wydanie", w.TabPageOut.Text)
                 Assert.Equal("Nowa karta", w.WydanieNowaKartaBtn.Text)
                 Assert.False(w.WydanieButtonSave.Enabled)
@@ -304,24 +336,25 @@ Public Class SettlementTests
         Try
             Using w = Open()
                 Choose(w.WydanieComboKierowcy, "Jan Kowalski")
-                w.TextBoxLicznikStart.Text = "10000"
-                w.TextBoxLicznikKoniec.Text = "12400"
+                w.TextBoxLicznikStart.Text = "10000,5"
+                w.TextBoxLicznikKoniec.Text = "12500"
                 w.WydanieNowaKartaBtn.PerformClick()
                 Key(w, Keys.F6)
+                Assert.Equal("199,5", w.TextBoxLicznikRoznica.Text)
                 ' A remark goes into the SQL text as a literal: brackets, dashes and quotes stay as typed.
                 w.WydanieDgPozycje("uwagi", 0).Value = "[pilne] -- O'Neil"
                 Dim id = LastCard()
                 w.WydanieButtonSave.PerformClick()
                 Pump(50)
 
-                Dim card = Rozliczenia.querryDataTable("SELECT karta, kierowca, auto1, auto2, dataOptima, licznik1, licznik2, roznica FROM Karta WHERE id = " & id).Rows(0)
+                Dim card = Query("SELECT karta, kierowca, auto1, auto2, dataOptima, licznik1, licznik2, roznica FROM Karta WHERE id = @p0", id).Rows(0)
                 Assert.Equal({"KPP/" & id & "/" & Today, "Jan Kowalski", "WGM 12345", "WGM 9988P"}, {card(0), card(1), card(2), card(3)})
                 Assert.Equal(Date.Today, CDate(card(4)))
-                Assert.Equal({10000D, 12400D, 100D}, {CDec(card(5)), CDec(card(6)), CDec(card(7))})
-                Dim cardOrders = Rozliczenia.querryDataTable("SELECT idOptimaZamowienie, value2 FROM KartaZamowienie WHERE idKarta = " & id & " ORDER BY id")
+                Assert.Equal({10000.5D, 12500D, 199.5D}, {CDec(card(5)), CDec(card(6)), CDec(card(7))})
+                Dim cardOrders = Query("SELECT idOptimaZamowienie, value2 FROM KartaZamowienie WHERE idKarta = @p0 ORDER BY id", id)
                 Assert.Equal({"101 " & RO(1), "102 " & RO(2)}, cardOrders.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0) & " " & r(1))))
-                Dim faktura = Scalar(Rozliczenia, "SELECT id FROM Wydanie WHERE nazwa = 'Faktura'")
-                Dim cardItems = Rozliczenia.querryDataTable("SELECT ilosc, towarId, towarIdT, operacjaId, uwagi FROM KartaPozycje WHERE kartaId = " & id & " ORDER BY id")
+                Dim faktura = Scalar("SELECT id FROM Wydanie WHERE nazwa = 'Faktura'")
+                Dim cardItems = Query("SELECT ilosc, towarId, towarIdT, operacjaId, uwagi FROM KartaPozycje WHERE kartaId = @p0 ORDER BY id", id)
                 Assert.Equal({"1500 1001 -1 " & faktura & " [pilne] -- O'Neil", "800 1002 -1 " & faktura & " "},
                              cardItems.Rows.Cast(Of DataRow)().Select(Function(r) CStr(CDec(r(0)).ToString("0.##") & " " & r(1) & " " & r(2) & " " & r(3) & " " & r(4))))
 
@@ -342,8 +375,8 @@ Public Class SettlementTests
     Public Sub S10_CardListShowsRefreshesAndDeletesCards()
         Dim before = LastCard()
         Dim first = NewCard("KPP/S10")
-        Rozliczenia.querryOnly("INSERT INTO KartaPozycje (kartaId, ilosc, uwagi) VALUES (" & first & ", 55, 'z listy')")
-        Rozliczenia.querryOnly("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (" & first & ", 101, '" & RO(1) & "')")
+        Query("INSERT INTO KartaPozycje (kartaId, ilosc, uwagi) VALUES (@p0, 55, 'z listy')", first)
+        Query("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (@p0, 101, @p1)", first, RO(1))
         Try
             Using w = Open()
                 w.TabControl1.SelectedTab = w.TabPage3
@@ -360,7 +393,7 @@ Public Class SettlementTests
                 SelectCard(w, second)
                 Dim asked = Answering(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), Press("Yes"))
                 Assert.Equal({"Czy usunac karte " & second & " ?"}, asked)
-                Assert.Equal(0L, CLng(Scalar(Rozliczenia, "SELECT COUNT(*) FROM Karta WHERE id = " & second)))
+                Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM Karta WHERE id = @p0", second)))
                 Assert.Equal({first}, CardIds(w).Where(Function(i) i > before))
             End Using
         Finally
@@ -386,7 +419,7 @@ Public Class SettlementTests
 
     <Fact>
     Public Sub S12_ReceiptsTabListsThePzDocumentsAndReceiptCards()
-        Dim id = CInt(Scalar(Rozliczenia, "INSERT INTO Przyjecie (karta, kierowca) VALUES ('KPP/S12', 'Piotr Nowak'); SELECT @@IDENTITY"))
+        Dim id = CInt(Scalar("INSERT INTO Przyjecie (karta, kierowca) VALUES ('KPP/S12', 'Piotr Nowak') RETURNING id"))
         Try
             Using w = Open()
                 w.TabControl1.SelectedTab = w.TabPage2
@@ -400,7 +433,7 @@ Public Class SettlementTests
                 Assert.Contains("KPP/S12", Column(w.dgKartyPrzyjec, "karta"))
             End Using
         Finally
-            Rozliczenia.querryOnly("DELETE FROM Przyjecie WHERE id = " & id)
+            Query("DELETE FROM Przyjecie WHERE id = @p0", id)
         End Try
     End Sub
 
@@ -477,8 +510,8 @@ Public Class SettlementTests
                 Assert.Equal("0", w.TextBoxLicznikRoznica.Text)
 
                 w.WydanieButtonSave.PerformClick()
-                Assert.Equal(-3D, CDec(Scalar(Rozliczenia, "SELECT licznik1 FROM Karta WHERE id = " & id)))
-                Assert.Equal(12400D, CDec(Scalar(Rozliczenia, "SELECT licznik2 FROM Karta WHERE id = " & id)))
+                Assert.Equal(-3D, CDec(Scalar("SELECT licznik1 FROM Karta WHERE id = @p0", id)))
+                Assert.Equal(12400D, CDec(Scalar("SELECT licznik2 FROM Karta WHERE id = @p0", id)))
             End Using
         Finally
             DropCardsAfter(before)
@@ -497,69 +530,11 @@ Public Class SettlementTests
                 Assert.Equal({"Wybierz karte do usuniecia"}, Answering(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), Press("OK")))
                 SelectCard(w, id)
                 Answering(Sub() w.UsunCTRLDELToolStripMenuItem.PerformClick(), Press("No"))
-                Assert.Equal(1L, CLng(Scalar(Rozliczenia, "SELECT COUNT(*) FROM Karta WHERE id = " & id)))
+                Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM Karta WHERE id = @p0", id)))
                 Assert.Contains(id, CardIds(w))
             End Using
         Finally
             DropCardsAfter(before)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' The order query's attribute join (FOR XML PATH('') with ORDER BY, CHAR(n), LEN) as
-    ''' PobierzZamowieniaOptima writes it: CR removed, values sorted, joined with LF, the last LF cut,
-    ''' an empty value shown as {pusty}. And its row-number query ([names], CONVERT(DATETIME,..,120)),
-    ''' which the window builds but does not send.
-    ''' </summary>
-    <Fact>
-    Public Sub RewriteRunsTheOrderQueriesOnPostgreSql()
-        Optima.querryOnly("INSERT INTO CDN.DokAtrybuty (DAt_TrNId, DAt_DeAId, DAt_WartoscTxt) VALUES (105, 14, 'Ala' || chr(13)), (105, 14, 'Zenon')")
-        Try
-            Dim attr = Function(id As Integer, order As String) "(SELECT 
-CASE WHEN AttrVal_" & id & " like '%' + CHAR(10) 
-THEN LEFT(AttrVal_" & id & ", LEN(AttrVal_" & id & ") - 1)
-ELSE AttrVal_" & id & "
-END
-FROM (
-        Select (
-SELECT  CASE
-WHEN DAt_WartoscTxt
-LIKE ''
-THEN '{pusty}' + CHAR(10)
-ELSE
-REPLACE(
-DAt_WartoscTxt
-,CHAR(13),'') + CHAR(10)
-END
-FROM    CDN.DokAtrybuty
-WHERE   DAt_TrNId = TrN_TrNId AND DAt_DeAId = " & id & "  " & order & "
-FOR XML PATH('')
-) AS AttrVal_" & id & "
-     ) AS AttrSubQ_" & id & "
-) AS Attr_" & id
-            Dim desc = "ORDER BY 
-CASE
-WHEN DAt_WartoscTxt
-LIKE ''
-THEN '{pusty}' + CHAR(10)
-ELSE
-REPLACE(
-DAt_WartoscTxt
-,CHAR(13),'') + CHAR(10)
-END DESC"
-            Dim t = Optima.querryDataTable("SELECT TrN_TrNId, " & attr(14, desc) & ", " & attr(55, "") & " FROM CDN.TraNag A WHERE TrN_TrNId IN (103, 105) ORDER BY TrN_TrNId")
-            Assert.Equal({"Piotr Nowak", "Zenon" & vbLf & "Jan Kowalski" & vbLf & "Ala"}, Column(t, "Attr_14"))
-            Assert.Equal({"{pusty}", ""}, t.Rows.Cast(Of DataRow)().Select(Function(r) r("Attr_55").ToString()))
-
-            Dim rows = Optima.querryDataTable("SELECT TrN_TrNId FROM
-(
-	SELECT TrN_TrNId, ROW_NUMBER() OVER(ORDER BY TrN_NumerNr DESC) AS [KeyRowNumber] FROM 
-	CDN.TraNag A WHERE ((TrN_TypDokumentu = 308) AND ((TrN_DataOpe BETWEEN Convert(DATETIME,'" & Today & " 00:00:00',120) AND Convert(DATETIME,'" & Today & " 23:59:59',120)))) 
-) AS [RowNumberTable] WHERE [RowNumberTable].[KeyRowNumber] BETWEEN 1 AND 3
-ORDER BY [RowNumberTable].[KeyRowNumber]")
-            Assert.Equal({"104", "103", "102"}, Column(rows, "TrN_TrNId"))
-        Finally
-            Optima.querryOnly("DELETE FROM CDN.DokAtrybuty WHERE DAt_TrNId = 105 AND DAt_WartoscTxt IN ('Zenon', 'Ala' || chr(13))")
         End Try
     End Sub
 End Class

@@ -1,6 +1,6 @@
 Imports System.Threading
 
-''' <summary>START-1, START-2 and the settings window opening.</summary>
+''' <summary>START-1 and START-2.</summary>
 Public Class StartTests
 
     ''' <summary>Runs the program's own start with the arguments and returns the window it opened.</summary>
