@@ -95,22 +95,24 @@ Public Class BotConsoleTests
             ' the columns are named as the database gives them
             Dim column = Function(name As String) grid.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.Name.Equals(name, StringComparison.OrdinalIgnoreCase)).Index
             Dim chat As Integer = column("telegramChatId")
-            ' the row the grid adds once typing starts in its last line (Mono's grid fails to add it itself)
-            CType(grid.DataSource, DataTable).Rows.Add()
-            Dim row As Integer = grid.NewRowIndex - 1
-            For Each edit In {New String() {"telegramChatId", "7002"}, New String() {"name", "Piotr Nowak"}}
-                grid.CurrentCell = grid(column(edit(0)), row)
-                Assert.True(grid.BeginEdit(True))
-                grid.EditingControl.Text = edit(1)
-                Assert.True(grid.EndEdit())
-                Pump()
-            Next
-            Dim stored As DataTable = bot.Db.querryDataTable("SELECT uid, name FROM TelegramUsers WHERE telegramChatId = '7002'")
-            Assert.Equal("Piotr Nowak", stored.Rows.Cast(Of DataRow)().Single()("name"))
+            ' typed into a cell as a user does, then left with the key (Tab or Enter)
+            Dim type = Sub(row As Integer, name As String, text As String, key As Keys)
+                           grid.CurrentCell = grid(column(name), row)
+                           Assert.True(grid.BeginEdit(True))
+                           grid.EditingControl.Text = text
+                           grid.EditingControl.PreProcessMessage(Message.Create(grid.EditingControl.Handle, &H100, New IntPtr(key), IntPtr.Zero))
+                           Pump()
+                       End Sub
+            Dim added As Integer = grid.NewRowIndex
+            type(added, "name", "Piotr Nowak", Keys.Tab)
+            Dim uid As String = grid("uid", added).Value.ToString()
+            Assert.Equal(uid, bot.Db.querryDataTable("SELECT uid FROM TelegramUsers WHERE name = 'Piotr Nowak' AND telegramChatId IS NULL").Rows.Cast(Of DataRow)().Single()(0).ToString())
+            type(added, "telegramChatId", "7002", Keys.Enter)
+            Assert.Equal(uid, bot.Db.querryDataTable("SELECT uid FROM TelegramUsers WHERE name = 'Piotr Nowak' AND telegramChatId = '7002'").Rows.Cast(Of DataRow)().Single()(0).ToString())
 
             w.SyncOptimaToolStripButton.PerformClick()
             Dim shown = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) r.Cells(chat).Value?.ToString() = "7002")
-            Assert.Equal(stored.Rows(0)("uid").ToString(), shown.Cells("uid").Value.ToString())
+            Assert.Equal(uid, shown.Cells("uid").Value.ToString())
 
             grid.ClearSelection()
             ' none selected: a message, nothing removed
