@@ -1480,7 +1480,9 @@ StartFilter:
     End Sub
 
     Private Sub DataGridViewTelegramUsers_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridViewTelegramUsers.CellEndEdit
-        ' A row typed into the new line is still pending in its table: committed first, it reads as a row of the table (Mono takes a pending row for the new line, reads its cells as Nothing and fails to commit it).
+        ' A row typed into the new line is still pending in its table: committed first, it reads as a
+        ' row of the table (Mono takes a pending row for the new line, reads its cells as Nothing and
+        ' fails to commit it).
         DataGridViewTelegramUsers.BindingContext(DataGridViewTelegramUsers.DataSource).EndCurrentEdit()
 
         If IsDBNull(DataGridViewTelegramUsers(e.ColumnIndex, e.RowIndex).Value) Then Exit Sub

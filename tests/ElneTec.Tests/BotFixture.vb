@@ -6,7 +6,8 @@ Imports Newtonsoft.Json.Linq
 
 ''' <summary>
 ''' The bot console as the program opens it, with its bot and ChatGPT pointed at a stand-in server
-''' on a free port of 127.0.0.1 and a bot user (chat 7001, driver Jan Kowalski). Dispose stops the bot, closes the console and puts everything back.
+''' on a free port of 127.0.0.1 and a bot user (chat 7001, driver Jan Kowalski). Dispose stops the
+''' bot, closes the console and puts everything back.
 ''' </summary>
 Public Class BotConsole
     Implements IDisposable
