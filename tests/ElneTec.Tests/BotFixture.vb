@@ -182,7 +182,7 @@ Public Class BotConsole
             Close()
         Finally
             DeleteBuffers()
-            Db.querryOnly("DELETE FROM TelegramUsers WHERE telegramChatId IN ('7001', '7002') OR name = 'Bez czatu'")
+            Db.querryOnly("DELETE FROM TelegramUsers WHERE telegramChatId IN ('7001', '7002', '7003') OR name = 'Bez czatu'")
             For Each p In Saved
                 Settings(p.Key) = p.Value
             Next

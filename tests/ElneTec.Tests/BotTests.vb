@@ -109,6 +109,10 @@ Public Class BotConsoleTests
             Assert.Equal(uid, bot.Db.querryDataTable("SELECT uid FROM TelegramUsers WHERE name = 'Piotr Nowak' AND telegramChatId IS NULL").Rows.Cast(Of DataRow)().Single()(0).ToString())
             type(added, "telegramChatId", "7002", Keys.Enter)
             Assert.Equal(uid, bot.Db.querryDataTable("SELECT uid FROM TelegramUsers WHERE name = 'Piotr Nowak' AND telegramChatId = '7002'").Rows.Cast(Of DataRow)().Single()(0).ToString())
+            ' a second user, typed into the new line the same way, gets its own uid
+            type(grid.NewRowIndex, "name", "Adam Nowy", Keys.Tab)
+            type(grid.CurrentCell.RowIndex, "telegramChatId", "7003", Keys.Enter)
+            Assert.NotEqual(uid, bot.Db.querryDataTable("SELECT uid FROM TelegramUsers WHERE name = 'Adam Nowy' AND telegramChatId = '7003'").Rows.Cast(Of DataRow)().Single()(0).ToString())
 
             w.SyncOptimaToolStripButton.PerformClick()
             Dim shown = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) r.Cells(chat).Value?.ToString() = "7002")
