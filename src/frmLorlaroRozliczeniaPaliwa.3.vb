@@ -205,9 +205,9 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 
             Process.Start(My.Application.Info.DirectoryPath & "\_xenix.upgrade.file.exe", My.Application.Info.AssemblyName & ".exe")
         Else
-            If File.Exists("_xenix.upgrade.file.exe") Then
+            If File.Exists(My.Application.Info.DirectoryPath & "\_xenix.upgrade.file.exe") Then
                 Try
-                    File.Delete("_xenix.upgrade.file.exe")
+                    File.Delete(My.Application.Info.DirectoryPath & "\_xenix.upgrade.file.exe")
                 Catch ex As Exception
 
                 End Try

@@ -417,7 +417,8 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
             Dim tmpUwagi As String = WydanieDgPozycje.Item("uwagi", i).Value
             Dim tmpTowarID As Integer = WydanieDgPozycje.Item("towarIdlocal", i).Value
             Dim pCell As DataGridViewComboBoxCell = CType(WydanieDgPozycje.Item("towar", i), DataGridViewComboBoxCell)
-            Dim pItem1 As PetroItem
+            ' A product left empty or not in the list is written as 0, as the operation is.
+            Dim pItem1 As New PetroItem("", 0, 0)
             For Each pItem As PetroItem In pCell.Items
                 If pItem.Text = pCell.Value Then
                     pItem1 = pItem
@@ -609,8 +610,12 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         Next
 
         ' Same formula as after loading items, but quantities shown in red are left out of the
-        ' sum.
-        TextBoxLicznikRoznica.Text = (TextBoxLicznikKoniec.Text - TextBoxLicznikStart.Text) - tmpAmount
+        ' sum; non-numeric meter text shows the message, as there.
+        Try
+            TextBoxLicznikRoznica.Text = (TextBoxLicznikKoniec.Text - TextBoxLicznikStart.Text) - tmpAmount
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
     End Sub
 
     Private Sub WydanieDgPozycje_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles WydanieDgPozycje.DataError

@@ -49,7 +49,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     Private Sub InPobierzPrzyjeciaOptima()
 
         Dim dataOd As String = "2023-01-01 00:00:00"
-        Dim dataDo As String = "2023-06-31 23:59:59"
+        Dim dataDo As String = "2023-06-30 23:59:59"
 
         'Pobierz całe PZ 
         Dim sqlTxt As String = vbLf & "                                         " &
@@ -65,7 +65,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
                                          "LEFT OUTER JOIN CDN.Magazyny C ON C.MAG_Magid = A.TRN_Magzrdid" & vbLf &
                                          "LEFT OUTER JOIN CDN.PodmiotyView Pod ON Pod.Pod_PodId = A.TrN_PodId AND A.Trn_PodmiotTyp = Pod.Pod_PodmiotTyp" & vbLf &
                                          "LEFT OUTER JOIN CDN.PodmiotyView Odb ON Odb.Pod_PodId = A.TrN_OdbId AND A.Trn_OdbiorcaTyp = Odb.Pod_PodmiotTyp" & vbLf &
-                                         "WHERE ((TrN_TypDokumentu = 307) AND ((TrN_DataOpe BETWEEN Convert(DATETIME,'2023-05-05 00:00:00',120) AND Convert(DATETIME,'2023-06-08 23:59:59',120))))" & vbLf &
+                                         "WHERE ((TrN_TypDokumentu = 307) AND ((TrN_DataOpe BETWEEN Convert(DATETIME,'[DATA_START]',120) AND Convert(DATETIME,'[DATA_END]',120))))" & vbLf &
                                          "ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany" & vbLf &
                                          "                                     "
 

@@ -1,7 +1,7 @@
 -- Stand-in for the Comarch Optima database (schema CDN) that the program reads: only the tables,
 -- columns, view and procedure its queries name, in PostgreSQL, with a small sample. Orders are
 -- dated relative to the day the database is made (DbSetup makes it again on another day); the
--- PZ documents sit inside the fixed range that the receipts tab asks for (2023-05-05..2023-06-08).
+-- PZ documents sit inside the fixed range that the receipts tab asks for (2023-01-01..2023-06-30).
 CREATE SCHEMA cdn;
 
 CREATE TABLE cdn.Kategorie (
@@ -208,11 +208,11 @@ SELECT n, a, v FROM (VALUES
 INSERT INTO cdn.Awizo VALUES (1, 'AW/1/' || to_char(current_date, 'YYYY'), 0);
 INSERT INTO cdn.DokRelacje (DoR_ParentId, DoR_ParentTyp, DoR_DokumentId, DoR_DokumentTyp) VALUES (101, 308, 1, 380);
 
--- Goods received notes (307): PZ/7 and PZ/8 inside the receipts tab's range, PZ/9 after it.
+-- Goods received notes (307): PZ/7 (March) and PZ/8 inside the receipts tab's range, PZ/9 after it.
 INSERT INTO cdn.TraNag (TrN_TrNId, TrN_TypDokumentu, TrN_NumerPelny, TrN_NumerString, TrN_NumerNr, TrN_NumerObcy,
         TrN_DataDok, TrN_DataWys, TrN_DataOpe, TrN_MagZrdId, TrN_PodId, TrN_OdbId, TrN_PodNazwa1, TrN_PodNazwa2,
         TrN_PodMiasto, TrN_PodNipE, TrN_RazemNetto, TrN_RazemBrutto) VALUES
-    (201, 307, 'PZ/7/2023', 'PZ/@numer/2023', 7, 'FV/2023/05/118', '2023-05-10', '2023-05-10', '2023-05-10 08:30',
+    (201, 307, 'PZ/7/2023', 'PZ/@numer/2023', 7, 'FV/2023/03/118', '2023-03-10', '2023-03-10', '2023-03-10 08:30',
         1, 4, NULL, 'ORLEN PALIWA', 'sp. z o.o.', 'Płock', '774-000-14-54', 162601.63, 200000.00),
     (202, 307, 'PZ/8/2023', 'PZ/@numer/2023', 8, 'F/3321/23', '2023-06-01', '2023-06-01', '2023-06-01 12:00',
         1, 5, NULL, 'LOTOS PALIWA', '', 'Gdańsk', '583-000-11-90', 81300.81, 100000.00),

@@ -302,6 +302,8 @@ Public Class SettlementTests
 
             w.TextBoxLicznikStart.Text = "10 000 l"
             Assert.Equal(Color.Red, w.TextBoxLicznikStart.ForeColor)
+            ' summing then shows the conversion error, as loading does
+            Assert.Contains("10 000 l", Answering(Sub() w.WydanieSumujBtn.PerformClick(), Press("OK")).Single())
             w.TextBoxLicznikStart.Text = "10000"
             Assert.Equal(Color.Black, w.TextBoxLicznikStart.ForeColor)
         End Using
@@ -343,6 +345,8 @@ Public Class SettlementTests
                 Assert.Equal("199,5", w.TextBoxLicznikRoznica.Text)
                 ' A remark goes into the SQL text as a literal: brackets, dashes and quotes stay as typed.
                 w.WydanieDgPozycje("uwagi", 0).Value = "[pilne] -- O'Neil"
+                ' A row whose product was left empty is stored with product 0.
+                w.WydanieDgPozycje("ilosc", w.WydanieDgPozycje.Rows.Add()).Value = 40
                 Dim id = LastCard()
                 w.WydanieButtonSave.PerformClick()
                 Pump(50)
@@ -355,7 +359,7 @@ Public Class SettlementTests
                 Assert.Equal({"101 " & RO(1), "102 " & RO(2)}, cardOrders.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0) & " " & r(1))))
                 Dim faktura = Scalar("SELECT id FROM Wydanie WHERE nazwa = 'Faktura'")
                 Dim cardItems = Query("SELECT ilosc, towarId, towarIdT, operacjaId, uwagi FROM KartaPozycje WHERE kartaId = @p0 ORDER BY id", id)
-                Assert.Equal({"1500 1001 -1 " & faktura & " [pilne] -- O'Neil", "800 1002 -1 " & faktura & " "},
+                Assert.Equal({"1500 1001 -1 " & faktura & " [pilne] -- O'Neil", "800 1002 -1 " & faktura & " ", "40 0 0 0 "},
                              cardItems.Rows.Cast(Of DataRow)().Select(Function(r) CStr(CDec(r(0)).ToString("0.##") & " " & r(1) & " " & r(2) & " " & r(3) & " " & r(4))))
 
                 Assert.Equal({RO(1), RO(2)}, Orders(w))
@@ -425,6 +429,7 @@ Public Class SettlementTests
                 w.TabControl1.SelectedTab = w.TabPage2
                 Pump(50)
                 Dim g = w.InDataGridPrzyjeciaPz
+                ' the tab's range, 2023-01-01..2023-06-30, holds PZ/7 (March) and PZ/8 (June), not PZ/9 (July)
                 Assert.Equal({"PZ/7/2023", "PZ/8/2023"}, Column(g, "TRN_Numerpelny"))
                 ' The supplier's name parts are joined with one space before each non-empty part.
                 Assert.Equal({"ORLEN PALIWA sp. z o.o.", "LOTOS PALIWA"}, Column(g, "TRN_Podnazwa"))
@@ -440,7 +445,7 @@ Public Class SettlementTests
     <Fact>
     Public Sub S13_UpdateCheckHonoursNoUpgradeBin()
         Dim marker = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NoUpgrade.bin")
-        Dim leftover = "_xenix.upgrade.file.exe"
+        Dim leftover = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "_xenix.upgrade.file.exe")
         File.WriteAllText(marker, "")
         File.WriteAllText(leftover, "")
         Try
