@@ -379,7 +379,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
         Dim Updates As Update()
 
 
-        Updates = MyBotDrivers.Bot.GetUpdates()
+        ' The loop fetches the first batch itself, so updates pending at the start are handled too.
+        Updates = New Update() {}
 
 
         TgBootRun = True
@@ -632,7 +633,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                         Dim X2InlineMarkup As InlineKeyboardMarkup = MyInline
 
                                         Dim con As BotClient = MyBotDrivers.Bot
-                                        Dim sm As New SendMessageArgs(UpdateRow.Message.Chat.Id, AddressDostawy)
+                                        Dim sm As New SendMessageArgs(UpdateRow.Message.Chat.Id, Net.WebUtility.HtmlEncode(AddressDostawy))
                                         sm.ReplyMarkup = X2InlineMarkup
                                         sm.ParseMode = "HTML"
 
@@ -797,7 +798,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                             MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Zamówienie " & ZamowienieCancel & " zostało już zaakceptowane nie może zostać anulowane")
                                             Exit Select
                                         Else
-                                            TelRow.Delete()
+                                            Me.Invoke(Sub() TelRow.Delete())
                                             MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Zamówienie " & ZamowienieCancel & "  zostało anulowane")
                                             Exit For
 
@@ -882,7 +883,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 NewRowT.Item("dest") = dest
                                 NewRowT.Item("address") = ""
 
-                                Me.tmpDtTelegramDates.Rows.Add(NewRowT)
+                                ' The buffer is bound to its grid: rows are added and removed on the window's thread.
+                                Me.Invoke(Sub() Me.tmpDtTelegramDates.Rows.Add(NewRowT))
 
                                 Dim MyInline As New InlineKeyboardMarkup
                                 MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Anuluj dostawę", "/cancel=" & NewRowT.Item("zam").ToString)}}
@@ -926,7 +928,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     Dim StartInlineMarkup As InlineKeyboardMarkup = MyInline2
 
 
-                                    MyBotDrivers.Bot.EditMessageText(New EditMessageTextArgs(tmpDate & vbCrLf & DriverName & vbCrLf & MyTable) With {.ChatId = cb.Message.Chat.Id, .MessageId = cb.Message.MessageId, .ParseMode = "HTML", .ReplyMarkup = StartInlineMarkup})
+                                    MyBotDrivers.Bot.EditMessageText(New EditMessageTextArgs(tmpDate & vbCrLf & Net.WebUtility.HtmlEncode(DriverName) & vbCrLf & MyTable) With {.ChatId = cb.Message.Chat.Id, .MessageId = cb.Message.MessageId, .ParseMode = "HTML", .ReplyMarkup = StartInlineMarkup})
                                 Else
 
                                     MyBotDrivers.Bot.EditMessageText(New EditMessageTextArgs(tmpDate & vbCrLf & DriverName & " - brak zamowien") With {.ChatId = cb.Message.Chat.Id, .MessageId = cb.Message.MessageId})
@@ -1168,6 +1170,7 @@ StartFilter:
 
                 builder.Append("|").Append(Convert.ToString(field).Trim())
             Next
+            builder.Append("|" & vbCrLf)
 
         Next
 
@@ -1291,7 +1294,7 @@ StartFilter:
             If beginEndBorders Then
                 lineValues(lineValues.Length - 1) = ""
             End If
-            lista.Add(String.Join(tableColumnSeparator, lineValues))
+            lista.Add(Net.WebUtility.HtmlEncode(String.Join(tableColumnSeparator, lineValues)))
         Next
         lista.Add("</pre>")
         Return String.Join(Microsoft.VisualBasic.vbCrLf, lista)

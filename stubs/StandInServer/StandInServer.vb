@@ -164,6 +164,7 @@ Public Class StandInServer
             Case "sendMessage"
                 Need(args, "chat_id")
                 Need(args, "text", "Bad Request: message text is empty")
+                NeedHtml(args)
                 SyncLock Gate
                     Return MessageOf(args, NewMessageId())
                 End SyncLock
@@ -171,6 +172,7 @@ Public Class StandInServer
                 Need(args, "chat_id")
                 Need(args, "message_id")
                 Need(args, "text", "Bad Request: message text is empty")
+                NeedHtml(args)
                 Return MessageOf(args, args.Value(Of Integer)("message_id"))
             Case "getFile"
                 Need(args, "file_id")
@@ -228,6 +230,13 @@ Public Class StandInServer
 
     Private Shared Sub Need(args As JObject, name As String, Optional description As String = Nothing)
         If Not Given(args, name) Then Throw New BotError(400, If(description, "Bad Request: " & name & " is empty"))
+    End Sub
+
+    ''' <summary>HTML parse mode: a "<" or "&" that starts no supported tag or entity is refused.</summary>
+    Private Shared Sub NeedHtml(args As JObject)
+        If args.Value(Of String)("parse_mode") <> "HTML" Then Return
+        Dim rest As String = RegularExpressions.Regex.Replace(args.Value(Of String)("text"), "</?(b|strong|i|em|u|ins|s|strike|del|code|pre)>|&(lt|gt|amp|quot|#[0-9]+|#x[0-9a-fA-F]+);", "")
+        If rest.Contains("<") OrElse rest.Contains("&") Then Throw New BotError(400, "Bad Request: can't parse entities")
     End Sub
 
     Private Function NewMessageId() As Integer

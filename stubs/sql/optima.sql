@@ -175,7 +175,7 @@ INSERT INTO cdn.TraNag (TrN_TrNId, TrN_TypDokumentu, TrN_NumerPelny, TrN_NumerSt
         current_date, current_date, current_date, 1, 2, 2, 'ROLMEX', '532-100-20-30', '',
         'Rolmex sp. z o.o.', 'Radzymin', 'Polna 12', '05-250', 'Radzymin', 'baza maszyn', '600333444',
         '', 3252.03, 4000.00, 0),
-    (103, 308, 'RO/3/' || to_char(current_date, 'YYYY'), 'RO/@numer/' || to_char(current_date, 'YYYY'), 3, 'B-15',
+    (103, 308, 'RO/3/' || to_char(current_date, 'YYYY'), 'RO/@numer/' || to_char(current_date, 'YYYY'), 3, 'B&15',
         current_date, current_date, current_date, 1, 3, 3, 'BUDOMAX', '118-200-30-40', '',
         'Budomax S.A.', 'Warszawa', 'Marywilska 44', '03-228', 'Warszawa', 'plac budowy', '600555666',
         'po 12:00', 10569.11, 13000.00, 0),

@@ -54,8 +54,8 @@ Public Class BotConsole
     End Sub
 
     ''' <summary>
-    ''' Shows a new console; with a token, waits for the bot's second getUpdates: the first batch
-    ''' only goes to MyBotDrivers.OnUpdate, and the stop button works once the loop has begun.
+    ''' Shows a new console; with a token, waits for the bot's second getUpdates: the stop button
+    ''' works once the loop has begun.
     ''' </summary>
     Public Sub Open(Optional fresh As Boolean = False)
         Window = New frmTelegramBot

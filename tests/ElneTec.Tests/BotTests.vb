@@ -58,6 +58,10 @@ Public Class BotConsoleTests
             bot.Awaited("chat/completions", "Cześć, nazywam się Jan Kowalski")
             bot.Awaited("sendMessage", """chat_id"":""7001""", "Odpowiedź na: Cześć, nazywam się Jan Kowalski")
             Assert.DoesNotContain(bot.Server.Calls, Function(c) c.Contains("Bez czatu"))
+            ' a user stored after the one without a chat id is still found
+            bot.Db.querryOnly("INSERT INTO TelegramUsers (name, telegramChatId) VALUES ('Piotr Nowak', '7002')")
+            bot.Window.ButtonReloadData.PerformClick()
+            Assert.Equal(2, Texts(bot.Post(Says(7002, "/mycheckout"))).Count)
             ' and the bot goes on answering, also a chat it does not know
             Assert.Contains("Wygląda na to, że nie masz na dzień " & TodayText & " żadnych zamówień.", Texts(bot.Post(Says(Dispatcher, "/mycheckout"))))
         End Using
@@ -228,7 +232,7 @@ Public Class BotChatTests
             Dim edited = Args(bot.Post(Presses(Dispatcher, "/zam=Piotr Nowak", 42)).Single(Function(c) c.StartsWith("editMessageText ")))
             Assert.Equal(42, edited.Value(Of Integer)("message_id"))
             Assert.Equal("HTML", edited.Value(Of String)("parse_mode"))
-            Assert.Equal(String.Join(vbCrLf, TodayText, "Piotr Nowak", "<pre>", " " & Order(3) & " B-15 BUDOMAX ", " " & Order(4) & "      ROLMEX  ", "</pre>"), edited.Value(Of String)("text"))
+            Assert.Equal(String.Join(vbCrLf, TodayText, "Piotr Nowak", "<pre>", " " & Order(3) & " B&amp;15 BUDOMAX ", " " & Order(4) & "      ROLMEX  ", "</pre>"), edited.Value(Of String)("text"))
         End Using
     End Sub
 
@@ -297,7 +301,12 @@ Public Class BotRuleTests
     Public Sub RepeatedFinishAndCancelFollowTheDeliveryState()
         Using bot As New BotConsole()
             Dim finish As String = "/finish=7001|Jan Kowalski|" & Order(1)
+            ' the buffer's grid gets its rows added and removed on the window's own thread
+            Dim threads As New HashSet(Of Integer)
+            AddHandler bot.Window.DataGridViewTelegramData.RowsAdded, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+            AddHandler bot.Window.DataGridViewTelegramData.RowsRemoved, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
             Dim calls = bot.Post(Presses(Driver, finish), Presses(Driver, finish), Presses(Driver, "/cancel=" & Order(1)))
+            Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, threads)
             Assert.Contains(calls, Function(c) c.StartsWith("answerCallbackQuery ") AndAlso c.Contains("Uzupełnij lepiej ilość litrów..."))
             Assert.Equal("Zamówienie " & Order(1) & "  zostało anulowane", Texts(calls).Last())
             Assert.Empty(bot.Deliveries())
@@ -348,7 +357,7 @@ Public Class BotHelperTests
     Public Sub HelpersConvertTablesAndMakeKeyboards()
         Dim allowed As New List(Of String) From {"zam", "kierowca"}
         Assert.Equal("<table><tr><td>zam</td><td>kierowca</td></tr><tr><td>RO/1</td><td>Jan</td></tr><tr><td>RO/2</td><td>Piotr</td></tr></table>", frmTelegramBot.ConvertDataTableToHTML(Table(), allowed))
-        Assert.Equal("|RO/1|Jan|RO/2|Piotr", frmTelegramBot.ConvertDataTableToMarkDown(Table(), allowed).ToString())
+        Assert.Equal("|RO/1|Jan|" & vbCrLf & "|RO/2|Piotr|" & vbCrLf, frmTelegramBot.ConvertDataTableToMarkDown(Table(), allowed).ToString())
 
         Dim keys As Telegram.BotAPI.AvailableTypes.InlineKeyboardMarkup = frmTelegramBot.CreateInlineKeyboardButton(New Dictionary(Of String, String) From {{"A", "/a"}, {"B", "/b"}, {"C", "/c"}}, 2)
         Assert.Equal({"A=/a B=/b", "C=/c"}, keys.InlineKeyboard.Select(Function(r) String.Join(" ", r.Select(Function(b) b.Text & "=" & b.CallbackData))))
