@@ -31,7 +31,8 @@ case "${1:-test}" in
 test)
     home=$(mktemp -d)   # the tests' own settings, apart from the user's
     cd tests/ElneTec.Tests/bin/Debug/net48
-    HOME=$home x mono "$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: //')xunit.runner.console/2.9.3/tools/net452/xunit.console.exe" ElneTec.Tests.dll -noshadow
+    # Mono's crash reporter can hang after a native crash: a run that outlasts 20 minutes is ended
+    HOME=$home x timeout -k 30 1200 mono "$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: //')xunit.runner.console/2.9.3/tools/net452/xunit.console.exe" ElneTec.Tests.dll -noshadow
     ;;
 app)
     cd "$BIN" && x mono ElneTec.exe

@@ -528,9 +528,9 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
                                         Dim divb As Double = InputValue Mod 1
                                         If divb = 0 Then
-                                            TelRow.Item("value1") = UpdateRow.Message.Text
+                                            Me.Invoke(Sub() TelRow.Item("value1") = UpdateRow.Message.Text)
                                         Else
-                                            TelRow.Item("value1") = UpdateRow.Message.Text
+                                            Me.Invoke(Sub() TelRow.Item("value1") = UpdateRow.Message.Text)
                                         End If
                                     Else
                                         MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "Wprowadź poprawną wartość... np. 1000 lub dziesiętnie 1000,50 tylko liczby...")
@@ -539,7 +539,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
 
                                     Try
-                                        TelRow.Item("valid2") = CInt(UpdateRow.Message.Text / TelRow.Item("valid1") * 100) & " %"
+                                        Me.Invoke(Sub() TelRow.Item("valid2") = CInt(UpdateRow.Message.Text / TelRow.Item("valid1") * 100) & " %")
                                     Catch ex As Exception
                                         Dim x As String = ex.Message
 
@@ -560,9 +560,9 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                         If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
                                             Dim divb As Double = InputValue Mod 1
                                             If divb = 0 Then
-                                                TelRow.Item("value2") = UpdateRow.Message.Text
+                                                Me.Invoke(Sub() TelRow.Item("value2") = UpdateRow.Message.Text)
                                             Else
-                                                TelRow.Item("value2") = UpdateRow.Message.Text
+                                                Me.Invoke(Sub() TelRow.Item("value2") = UpdateRow.Message.Text)
                                             End If
                                         Else
                                             MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "Wprowadz poprawna kwote... np. 1000, 150,50")
@@ -816,7 +816,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 Try
                                     For Each TelRow As DataRow In Me.tmpDtTelegramDates.Rows
                                         If TelRow.Item("zam") = cb.Data.Split("=")(1) Then
-                                            TelRow.Item("value2") = 0
+                                            Me.Invoke(Sub() TelRow.Item("value2") = 0)
                                             MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Dziekuje... Do zobaczenia przy następnym zamówieniu...")
                                             Exit Select
 
@@ -883,7 +883,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 NewRowT.Item("dest") = dest
                                 NewRowT.Item("address") = ""
 
-                                ' The buffer is bound to its grid: rows are added and removed on the window's thread.
+                                ' The buffer is bound to its grid: its rows are added, changed and removed on the window's thread.
                                 Me.Invoke(Sub() Me.tmpDtTelegramDates.Rows.Add(NewRowT))
 
                                 Dim MyInline As New InlineKeyboardMarkup

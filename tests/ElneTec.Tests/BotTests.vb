@@ -301,10 +301,12 @@ Public Class BotRuleTests
     Public Sub RepeatedFinishAndCancelFollowTheDeliveryState()
         Using bot As New BotConsole()
             Dim finish As String = "/finish=7001|Jan Kowalski|" & Order(1)
-            ' the buffer's grid gets its rows added and removed on the window's own thread
+            ' the buffer's grid gets its rows added, changed and removed on the window's own thread
             Dim threads As New HashSet(Of Integer)
             AddHandler bot.Window.DataGridViewTelegramData.RowsAdded, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
             AddHandler bot.Window.DataGridViewTelegramData.RowsRemoved, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+            AddHandler CType(bot.Window.DataGridViewTelegramData.DataSource, DataTable).ColumnChanged,
+                Sub(sender, e) If e.Row.RowState <> DataRowState.Detached Then threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
             Dim calls = bot.Post(Presses(Driver, finish), Presses(Driver, finish), Presses(Driver, "/cancel=" & Order(1)))
             Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, threads)
             Assert.Contains(calls, Function(c) c.StartsWith("answerCallbackQuery ") AndAlso c.Contains("Uzupełnij lepiej ilość litrów..."))
@@ -314,6 +316,7 @@ Public Class BotRuleTests
             calls = bot.Post(Presses(Driver, finish), Says(Driver, "1500"), Presses(Driver, "/zeromoney=" & Order(1)), Presses(Driver, finish), Presses(Driver, "/cancel=" & Order(1)))
             Assert.Equal({"Dziekuje... Do zobaczenia przy następnym zamówieniu...", "Dostawa została już zrealizowana...",
                           "Zamówienie " & Order(1) & " zostało już zaakceptowane nie może zostać anulowane"}, Texts(calls).Skip(2))
+            Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, threads)
             Dim row = bot.Deliveries().Single()
             Assert.Equal(New Object() {1500D, 0D}, New Object() {row("value1"), row("value2")})
         End Using
