@@ -1,8 +1,4 @@
 Partial Public Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
-    'Wymagane przez Projektanta formularzy systemu Windows
-
     Dim log As New xenix.log.logi(My.Application.Info.DirectoryPath, My.Application.Info.AssemblyName, xenix.log.logi.LogTyp.LogBoth, 9999990L)
 
     Dim tmpViewOptima As New DataTable

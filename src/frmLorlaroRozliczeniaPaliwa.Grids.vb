@@ -1,6 +1,4 @@
 Partial Public Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
 
     Private Sub PobierzZrealizowaneZamowienia()
         ' The inner join keeps only orders whose idKarta matches a Karta row, so orders without a

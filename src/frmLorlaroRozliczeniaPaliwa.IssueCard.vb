@@ -10,8 +10,6 @@ Imports Telegram.BotAPI.AvailableTypes
 Imports DGV = xenix.form.ui.dgv
 
 Partial Public Class frmLorlaroRozliczeniaPaliwa
-    Inherits Form
-
 #Region "Zatankowane"
     Private Sub DataGridZamowieniaOptima(Optional Kierowca As String = "")
 

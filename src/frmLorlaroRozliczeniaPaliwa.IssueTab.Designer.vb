@@ -1,6 +1,4 @@
 Partial Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
     Friend WithEvents ButtonOpenFile As Button
     Friend WithEvents Label4 As Label
     Friend WithEvents Label3 As Label

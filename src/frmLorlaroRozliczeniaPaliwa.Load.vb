@@ -8,8 +8,6 @@ Imports xenix.sql
 Imports xenix.strings
 
 Partial Public Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
     Private Sub PrepareDictonary()
         dictColumns.Add("select", "...")
         dictColumns.Add("TRN_Numerpelny", "Dokument")

@@ -4,8 +4,6 @@ Imports System.IO
 Imports xenix.sql
 
 Partial Public Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
 
     ''' <summary>
     ''' Loads sales orders (TrN_TypDokumentu = 308) whose TrN_DataWys falls in the range from the

@@ -13,8 +13,6 @@ Imports xenix.form
 Imports ElneTec.V_KartyRabatowe
 
 Partial Public Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
     ''' <summary>
     ''' Only columns whose name is a key in dictColumns stay visible. A key mapped to an empty
     ''' string keeps the default header but still shows the column.

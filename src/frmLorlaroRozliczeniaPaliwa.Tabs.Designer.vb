@@ -1,6 +1,4 @@
 Partial Class frmLorlaroRozliczeniaPaliwa
-    Inherits System.Windows.Forms.Form
-
     Friend WithEvents TextBoxLicznikWylanych As TextBox
     Friend WithEvents Button2 As Button
     Friend WithEvents Label6 As Label
