@@ -26,10 +26,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         Dim querryMatrixList As String
         Dim querryMatrixView As String
         Dim querryView As String
-        ' The XElement only carries the multi-line SQL text. Assigning it to a String is a
-        ' narrowing conversion, which needs Option Strict Off, and returns the element's Value.
-        ' Characters such as < or & in the SQL therefore come back unescaped.
-        Dim _xTemp As New XElement("sql")
         ' Each Attr_N column joins every DokAtrybuty value with DAt_DeAId = N for the order
         ' through FOR XML PATH(''). CR characters are removed, an empty value becomes {pusty},
         ' each value is followed by LF, and the final LF is cut off. Values "A" and "" give "A" LF
@@ -37,7 +33,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         ' FNSG_Attr_N reduces the same values to a single one with MIN, or MAX for id 14, so it
         ' can be sorted and compared. [LISTA_DOK_ID] must become a comma-separated list of
         ' TrN_TrNId values. An empty list leaves IN () and the statement fails.
-        _xTemp.Add("
+        querry = "
                                          SELECT TrN_TrNId, TRN_Numerpelny, TrN_NumerString, TrN_NumerNr, TrN_Anulowany, TRN_Numerobcy, TRN_Dataope, TRN_Datawys, MAG_Symbol, Odb.Pod_Kod AS Knt_OdbKod, TrN_PodAdres2, TRN_Opis, TRN_Razembrutto, AwZ_Numer, (SELECT 
 CASE WHEN AttrVal_8 like '%' + CHAR(10) 
 THEN LEFT(AttrVal_8, LEN(AttrVal_8) - 1)
@@ -345,17 +341,15 @@ WHERE DAt_TrNId = TrN_TrNId AND DAt_DeAId = 55
                     LEFT OUTER JOIN CDN.PodmiotyView Odb ON Odb.Pod_PodId = A.TrN_OdbId AND A.Trn_OdbiorcaTyp = Odb.Pod_PodmiotTyp
 LEFT OUTER JOIN cdn.traelem AS UsrA ON A.TRN_TrnId=UsrA.Tre_TrNId WHERE TrN_TrNId IN ([LISTA_DOK_ID]) 
 
-                                     ")
+                                     "
         ' The REL join keeps only relations with parent type 308 and document type 380, so
         ' AwZ_Numer and AWZ_Bufor stay NULL for orders without such a relation.
-        querry = _xTemp
 
-        _xTemp = New XElement("sql")
         ' Numbers the orders with TrN_DataOpe in the range. The ordering is attribute 45,
         ' warehouse symbol, attribute 14, issue date, then document number parts. Only TrN_TrNId
         ' for positions 1 to 37 is returned, in that order. Dates here filter on TrN_DataOpe, not
         ' TrN_DataWys.
-        _xTemp.Add("
+        querryMatrixList = "
                                               SELECT TrN_TrNId FROM
 (
 	SELECT TrN_TrNId, ROW_NUMBER() OVER(ORDER BY (
@@ -397,15 +391,13 @@ WHERE DAt_TrNId = TrN_TrNId AND DAt_DeAId = 14
 LEFT OUTER JOIN cdn.traelem AS UsrA ON A.TRN_TrnId=UsrA.Tre_TrNId WHERE ((TrN_TypDokumentu = 308) AND ((TrN_DataOpe BETWEEN Convert(DATETIME,'[DATA_START]',120) AND Convert(DATETIME,'[DATA_END]',120)))) 
 ) AS [RowNumberTable] WHERE [RowNumberTable].[KeyRowNumber] BETWEEN 1 AND 37
 ORDER BY [RowNumberTable].[KeyRowNumber]
-                                          ")
-        querryMatrixList = _xTemp
+                                          "
 
-        _xTemp = New XElement("sql")
         ' Same order header and line columns as the view query. It selects orders with
         ' ISNULL(TrN_ZwroconoCalaIlosc,0) > 2 and TrN_DataWys on or after the start, with no upper
         ' date bound. Only [DATA_START] appears in this text. Rows are sorted by the foreign
         ' number first.
-        _xTemp.Add("--TRN_Opis
+        querryMatrixView = "--TRN_Opis
                                             SELECT TrN_TrNId, TRN_Numerpelny, TRN_Numerobcy,TRN_Dataope, TRN_Datawys, MAG_Symbol, TrN_PodNipE, TrN_PodNipKraj, REPLACE(TrN_PodNipE, '-', '') AS TrN_PodNip, Odb.Pod_Kod AS Knt_OdbKod, TrN_PodAdres2, TRN_Razembrutto, AwZ_Numer, (SELECT
 CASE WHEN AttrVal_45 like '%' + CHAR(10)
 THEN LEFT(AttrVal_45, LEN(AttrVal_45) - 1)
@@ -574,15 +566,13 @@ LEFT OUTER JOIN CDN.PodmiotyView Odb ON Odb.Pod_PodId = A.TrN_OdbId AND A.Trn_Od
 LEFT OUTER JOIN cdn.traelem AS UsrA ON A.TRN_TrnId=UsrA.Tre_TrNId
 WHERE ((TrN_TypDokumentu = 308) AND (((ISNULL(TrN_ZwroconoCalaIlosc,0) > 2) ))) AND TrN_DataWys >= Convert(DATETIME,'[DATA_START]',120)
 ORDER BY TrN_NumerObcy, TrN_NumerString, TrN_NumerNr, TrN_Anulowany
-                                        ")
-        querryMatrixView = _xTemp
+                                        "
 
-        _xTemp = New XElement("sql")
         ' The address in Usr_Column4 joins city, street, postal code and post office with CAST(...
         ' AS nvarchar). Without a length, that cast keeps 30 characters per part. Under the
         ' default CONCAT_NULL_YIELDS_NULL setting, one NULL part makes the whole address NULL.
         ' TrN_PodNip is TrN_PodNipE with every hyphen removed, so "123-45" becomes "12345".
-        _xTemp.Add("
+        querryView = "
         --TRN_Opis
 SELECT TrN_TrNId, TRN_Numerpelny, TrN_NumerString, TrN_NumerNr, TrN_Anulowany, TRN_Numerobcy, TRN_Dataope, TRN_Datawys, MAG_Symbol, TrN_PodNipE, TrN_PodNipKraj, REPLACE(TrN_PodNipE, '-', '') AS TrN_PodNip, Odb.Pod_Kod AS Knt_OdbKod, TrN_PodAdres2, TRN_Razembrutto, AwZ_Numer,TRN_Opis, (SELECT
 CASE WHEN AttrVal_45 like '%' + CHAR(10)
@@ -752,8 +742,7 @@ LEFT OUTER JOIN CDN.PodmiotyView Odb ON Odb.Pod_PodId = A.TrN_OdbId AND A.Trn_Od
 LEFT OUTER JOIN cdn.traelem AS UsrA ON A.TRN_TrnId=UsrA.Tre_TrNId
 WHERE ((TrN_TypDokumentu = 308) AND ((TrN_DataWys BETWEEN Convert(DATETIME,'[DATA_START]',120) AND Convert(DATETIME,'[DATA_END]',120))))
 ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
-                                         ")
-        querryView = _xTemp
+                                         "
         ' String.Replace swaps every occurrence of the placeholder. The dates are pasted in as
         ' literal text inside the quotes, so they must keep the format built above.
         querryMatrixList = querryMatrixList.Replace("[DATA_START]", dataPoczatkowa)

@@ -68,12 +68,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
                                          "                                     "
 
 
-        Dim sqlElement As New XElement(XName.Get("sql", ""))
-
-        sqlElement.Add(sqlTxt)
-        sqlTxt = CStr(sqlElement)
-
-
         sqlTxt = sqlTxt.Replace("[DATA_END]", dataDo)
         sqlTxt = sqlTxt.Replace("[DATA_START]", dataOd)
 
