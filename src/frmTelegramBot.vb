@@ -58,7 +58,7 @@ Public Class frmTelegramBot
 
     Dim _log As New logi(My.Application.Info.DirectoryPath, "telegram." & My.Application.Info.AssemblyName)
 
-    Dim _xsa As New xenix.sql.addon
+    Dim _sqlAddon As New xenix.sql.addon
 
     Private Sub frmTelegramBot_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -79,13 +79,13 @@ Public Class frmTelegramBot
 
 
         For Each telRow As DataRow In tmpDtKierowcy.Rows
-            Dim usr As String = telRow.Item("DAt_WartoscTxt").ToString
-            txtTgLog.AppendText("Znalezliony kierowca w bazie Optima:  " & usr & vbCrLf)
+            Dim driver As String = telRow.Item("DAt_WartoscTxt").ToString
+            txtTgLog.AppendText("Znalezliony kierowca w bazie Optima:  " & driver & vbCrLf)
         Next
         For Each telRow As DataRow In tmpDtAuta.Rows
-            Dim usr As String = telRow.Item("DAt_WartoscTxt").ToString
-            Dim usrd As String = telRow.Item("Kat_Opis").ToString
-            txtTgLog.AppendText("Znalezlione auto w bazie Optima:  " & usr & " " & usrd & vbCrLf)
+            Dim car As String = telRow.Item("DAt_WartoscTxt").ToString
+            Dim carDescription As String = telRow.Item("Kat_Opis").ToString
+            txtTgLog.AppendText("Znalezlione auto w bazie Optima:  " & car & " " & carDescription & vbCrLf)
         Next
 
         If My.Settings.TelegramBotToken.Length > 5 Then
@@ -115,8 +115,8 @@ Public Class frmTelegramBot
 
     Private Sub frmTelegramBot_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
 
-        Me._xsa.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDates, "tmpTelegramData")
-        Me._xsa.DataTableToXmlFile(Me.FileTelegramCarsBuffor, Me.tmpDtTelegramCars, "tmpTelegramCars")
+        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDates, "tmpTelegramData")
+        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCarsBuffor, Me.tmpDtTelegramCars, "tmpTelegramCars")
     End Sub
 
     Private Sub DataTableLoadData()
@@ -137,7 +137,7 @@ Public Class frmTelegramBot
 
 
     Private Sub DataTableLoadOptimaData()
-        Dim xInvoice As XElement = <sql>
+        Dim xOrders As XElement = <sql>
         --TRN_Opis
 SELECT TrN_TrNId, TRN_Numerpelny, TrN_NumerString, TrN_NumerNr, TrN_Anulowany, TRN_Numerobcy, TRN_Dataope, TRN_Datawys, MAG_Symbol, TrN_PodNipE, TrN_PodNipKraj, REPLACE(TrN_PodNipE, '-', '') AS TrN_PodNip, Odb.Pod_Kod AS Knt_OdbKod, TrN_PodAdres2, TRN_Razembrutto, AwZ_Numer,TRN_Opis, (SELECT
 CASE WHEN AttrVal_45 like '%' + CHAR(10)
@@ -309,13 +309,11 @@ WHERE ((TrN_TypDokumentu = 308) AND ((TrN_DataWys BETWEEN Convert(DATETIME,'[DAT
 ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                          </sql>
 
-        Dim S1 As String = xInvoice
-        Dim S2 As String
-        S2 = S1
-        S2 = S2.Replace("[DATA_START]", DataFirstDayOfMonth(DateTime.Now).ToString("yyyy-MM-dd") & " 00:00:00")
-        S2 = S2.Replace("[DATA_END]", DataLastDayOfMonth(DateTime.Now).ToString("yyyy-MM-dd") & " 23:59:59")
+        Dim query As String = xOrders
+        query = query.Replace("[DATA_START]", DataFirstDayOfMonth(DateTime.Now).ToString("yyyy-MM-dd") & " 00:00:00")
+        query = query.Replace("[DATA_END]", DataLastDayOfMonth(DateTime.Now).ToString("yyyy-MM-dd") & " 23:59:59")
 
-        Me.tmpViewOptima = sqlOptima.querryDataTable(S2)
+        Me.tmpViewOptima = sqlOptima.querryDataTable(query)
     End Sub
 
 
@@ -356,9 +354,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
         StartMarkup.ResizeKeyboard = True
 
-        Dim MyKeyboard As ReplyKeyboardMarkup
-        MyKeyboard = StartMarkup
-
 
         If My.Settings.TelegramBotSendFirstInfo = True Then
 
@@ -375,7 +370,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
             Next
         End If
 
-        Dim add As New xenix.strings.addon
         Dim Updates As Update()
 
 
@@ -418,16 +412,16 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                         If IsNothing(UpdateRow.Message.Photo) = False Then
                             System.Diagnostics.Debug.WriteLine("DEBUG_TG_MESSAGE_PHOTO:" & UpdateRow.Message.Photo.Count.ToString)
-                            For photon As Integer = 0 To UpdateRow.Message.Photo.Count - 1
-                                If photon = UpdateRow.Message.Photo.Count - 1 Then
+                            For photoIndex As Integer = 0 To UpdateRow.Message.Photo.Count - 1
+                                If photoIndex = UpdateRow.Message.Photo.Count - 1 Then
 
 
-                                    Dim ff As String = UpdateRow.Message.Photo(photon).FileId
-                                    Dim ff2 As String = MyBotDrivers.Bot.GetFile(ff).FilePath
-                                    Dim wdn As New xenix.net.wget.WebFileDownloader
-                                    wdn.DownloadFile(My.Settings.TelegramBotApiUrl & "/file/bot" & My.Settings.TelegramBotToken & "/" & ff2, My.Application.Info.DirectoryPath & "\" & UpdateRow.Message.Chat.Id.ToString & "_" & ff2.Replace("/", "_"))
-                                    wdn = Nothing
-                                    System.Diagnostics.Debug.WriteLine("DEBUG_TG_MESSAGE_PHOTO_URL:" & ff2)
+                                    Dim fileId As String = UpdateRow.Message.Photo(photoIndex).FileId
+                                    Dim filePath As String = MyBotDrivers.Bot.GetFile(fileId).FilePath
+                                    Dim downloader As New xenix.net.wget.WebFileDownloader
+                                    downloader.DownloadFile(My.Settings.TelegramBotApiUrl & "/file/bot" & My.Settings.TelegramBotToken & "/" & filePath, My.Application.Info.DirectoryPath & "\" & UpdateRow.Message.Chat.Id.ToString & "_" & filePath.Replace("/", "_"))
+                                    downloader = Nothing
+                                    System.Diagnostics.Debug.WriteLine("DEBUG_TG_MESSAGE_PHOTO_URL:" & filePath)
                                 End If
                             Next
                         End If
@@ -445,8 +439,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 If MyRow.Item("chatid") = UpdateRow.Message.Chat.Id And MyRow.Item("start") = 0 And MyRow.Item("data") = tmpDate Then
                                     Dim InputValue As Double
                                     If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
-                                        Dim divb As Double = InputValue Mod 1
-                                        If divb = 0 Then
+                                        Dim fraction As Double = InputValue Mod 1
+                                        If fraction = 0 Then
                                             MyRow.Item("start") = UpdateRow.Message.Text
 
                                             TelegramEventsRemove(UpdateRow.Message.Chat.Id, "carcounterstart")
@@ -472,8 +466,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 If MyRow.Item("chatid") = UpdateRow.Message.Chat.Id And MyRow.Item("end") = 0 And MyRow.Item("data") = tmpDate Then
                                     Dim InputValue As Double
                                     If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
-                                        Dim divb As Double = InputValue Mod 1
-                                        If divb = 0 Then
+                                        Dim fraction As Double = InputValue Mod 1
+                                        If fraction = 0 Then
                                             MyRow.Item("end") = UpdateRow.Message.Text
 
                                             TelegramEventsRemove(UpdateRow.Message.Chat.Id, "carcounterend")
@@ -498,8 +492,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 If MyRow.Item("chatid") = UpdateRow.Message.Chat.Id And MyRow.Item("start") > 0 And MyRow.Item("data") = tmpDate Then
                                     Dim InputValue As Double
                                     If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
-                                        Dim divb As Double = InputValue Mod 1
-                                        If divb = 0 Then
+                                        Dim fraction As Double = InputValue Mod 1
+                                        If fraction = 0 Then
                                             MyRow.Item("val2") = UpdateRow.Message.Text
 
                                             TelegramEventsRemove(UpdateRow.Message.Chat.Id, "carcounterpump")
@@ -526,8 +520,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                                     Dim InputValue As Double
                                     If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
-                                        Dim divb As Double = InputValue Mod 1
-                                        If divb = 0 Then
+                                        Dim fraction As Double = InputValue Mod 1
+                                        If fraction = 0 Then
                                             Me.Invoke(Sub() TelRow.Item("value1") = UpdateRow.Message.Text)
                                         Else
                                             Me.Invoke(Sub() TelRow.Item("value1") = UpdateRow.Message.Text)
@@ -541,15 +535,13 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     Try
                                         Me.Invoke(Sub() TelRow.Item("valid2") = CInt(UpdateRow.Message.Text / TelRow.Item("valid1") * 100) & " %")
                                     Catch ex As Exception
-                                        Dim x As String = ex.Message
 
                                     End Try
 
                                     Dim MyInline As New InlineKeyboardMarkup
                                     MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Brak wpłaty", "/zeromoney=" & TelRow.Item("zam"))}}
-                                    Dim StartInlineMarkup As InlineKeyboardMarkup = MyInline
 
-                                    MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "Dziekuje... Czy pobrałeś jakieś pieniądze ? Jezeli tak wpisz kwote. Jeżeli nie wpisz 0 i wyślij mi teraz wiadomość...", replyMarkup:=StartInlineMarkup)
+                                    MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "Dziekuje... Czy pobrałeś jakieś pieniądze ? Jezeli tak wpisz kwote. Jeżeli nie wpisz 0 i wyślij mi teraz wiadomość...", replyMarkup:=MyInline)
 
                                     Exit Select
 
@@ -558,8 +550,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                                         Dim InputValue As Double
                                         If Double.TryParse(UpdateRow.Message.Text, InputValue) = True Then
-                                            Dim divb As Double = InputValue Mod 1
-                                            If divb = 0 Then
+                                            Dim fraction As Double = InputValue Mod 1
+                                            If fraction = 0 Then
                                                 Me.Invoke(Sub() TelRow.Item("value2") = UpdateRow.Message.Text)
                                             Else
                                                 Me.Invoke(Sub() TelRow.Item("value2") = UpdateRow.Message.Text)
@@ -586,9 +578,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 Dim tmpView As New DataView(tmpViewOptima, "Attr_14 Like '%" & DriverName & "%' AND Attr_45 ='" & tmpDate & "'", "", DataViewRowState.CurrentRows)
                                 Dim Markup As New InlineKeyboardMarkup
                                 Markup.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Pokaz zamowienia", "/zam=" & DriverName)}}
-                                Dim InlineMarkup As InlineKeyboardMarkup = Markup
                                 If tmpView.Count > 0 Then
-                                    MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, DriverName, replyMarkup:=InlineMarkup)
+                                    MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, DriverName, replyMarkup:=Markup)
                                 End If
 
                             Next
@@ -616,8 +607,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                             If tmpTable.Rows.Count > 0 Then
                                 For Each ViewRow As DataRow In tmpTable.Rows
 
-                                    Dim allowed As New List(Of String)
-                                    allowed.Add(ViewRow("TRN_Numerpelny") & ";" & ViewRow("TRN_Numerobcy"))
 
                                     Dim AddressDostawy As String = ViewRow("Usr_Column4").ToString
 
@@ -625,19 +614,16 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     If DataTableCheckValue(tmpDtTelegramDates, "zam", ViewRow("TRN_Numerpelny").ToString) = True Then
                                         Dim MyInline As New InlineKeyboardMarkup
                                         MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Zgłoś problem z dostawą do " & ViewRow("Knt_OdbKod").ToString, "/sendproblem=" & UpdateRow.Message.Chat.Id & "|" & DriverName & "|" & ViewRow("TRN_Numerpelny"))}}
-                                        Dim X2InlineMarkup As InlineKeyboardMarkup = MyInline
 
                                     Else
                                         Dim MyInline As New InlineKeyboardMarkup
                                         MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Zrealizuj dostawę do " & ViewRow("Knt_OdbKod").ToString, "/finish=" & UpdateRow.Message.Chat.Id & "|" & DriverName & "|" & ViewRow("TRN_Numerpelny"))}}
-                                        Dim X2InlineMarkup As InlineKeyboardMarkup = MyInline
 
-                                        Dim con As BotClient = MyBotDrivers.Bot
                                         Dim sm As New SendMessageArgs(UpdateRow.Message.Chat.Id, Net.WebUtility.HtmlEncode(AddressDostawy))
-                                        sm.ReplyMarkup = X2InlineMarkup
+                                        sm.ReplyMarkup = MyInline
                                         sm.ParseMode = "HTML"
 
-                                        con.SendMessage(sm)
+                                        MyBotDrivers.Bot.SendMessage(sm)
 
                                     End If
                                 Next
@@ -681,10 +667,9 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                                     Dim MyInline As New InlineKeyboardMarkup
                                     MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData(tmpResultStart, "/carcounterstart=" & DriverName & "|" & ItemStr), InlineButtonBuilder.SetCallbackData(tmpResultEnd, "/carcounterend=" & DriverName & "|" & ItemStr)}}
-                                    Dim X2InlineMarkup As InlineKeyboardMarkup = MyInline
 
 
-                                    MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "AUTO: " & ItemStr, replyMarkup:=X2InlineMarkup)
+                                    MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "AUTO: " & ItemStr, replyMarkup:=MyInline)
 
 
                                 Next
@@ -700,9 +685,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                             Dim MyInline As New InlineKeyboardMarkup
                             MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Naftobaza", "/nb="), InlineButtonBuilder.SetCallbackData("Cysterna", "/csb=")}}
-                            Dim X2InlineMarkup As InlineKeyboardMarkup = MyInline
 
-                            MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "Wybierz źródło dostawy", replyMarkup:=X2InlineMarkup)
+                            MyBotDrivers.Bot.SendMessage(UpdateRow.Message.Chat.Id, "Wybierz źródło dostawy", replyMarkup:=MyInline)
 
                             Continue For
 
@@ -718,7 +702,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
 
                     Case UpdateType.EditedMessage
-                        Dim EditedText As String = ""
                     Case UpdateType.InlineQuery
                     Case UpdateType.ChosenInlineResult
                     Case UpdateType.CallbackQuery
@@ -743,7 +726,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 End If
                             Next
 
-                            Me.tmpDtTelegramCars.NewRow()
                             Dim dtrow As DataRow = Me.tmpDtTelegramCars.NewRow
                             dtrow.Item("chatid") = cb.Message.Chat.Id
                             dtrow.Item("data") = tmpDate
@@ -776,7 +758,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                             Next
 
 
-                            Me.tmpDtTelegramCars.NewRow()
                             Dim dtrow As DataRow = Me.tmpDtTelegramCars.NewRow
                             dtrow.Item("chatid") = cb.Message.Chat.Id
                             dtrow.Item("data") = tmpDate
@@ -863,7 +844,6 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     End If
                                 Next
 
-                                Dim SplitData As String() = cb.Data.Split("|")
                                 Dim NewRowT As DataRow
                                 NewRowT = Me.tmpDtTelegramDates.NewRow
                                 NewRowT.Item("chatid") = cb.Message.Chat.Id
@@ -888,12 +868,9 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                                 Dim MyInline As New InlineKeyboardMarkup
                                 MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Anuluj dostawę", "/cancel=" & NewRowT.Item("zam").ToString)}}
-                                Dim X2InlineMarkup As InlineKeyboardMarkup = MyInline
-
-                                Dim Msg As Message
 
 
-                                Msg = MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Ile wylałeś litrów " & vbCrLf & dest2 & vbCrLf & "u " & dest & " ? " & vbCrLf & "Wpisz teraz i wyslij wiadomość :)", replyMarkup:=X2InlineMarkup)
+                                MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Ile wylałeś litrów " & vbCrLf & dest2 & vbCrLf & "u " & dest & " ? " & vbCrLf & "Wpisz teraz i wyslij wiadomość :)", replyMarkup:=MyInline)
 
 
                                 Continue For
@@ -909,8 +886,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 If tmpTable.Rows.Count > 0 Then
                                     Dim tmpArr As New List(Of String)
                                     For Each DR As DataRow In tmpTable.Rows
-                                        Dim nn As String = DR.Item("TRN_Numerpelny") & ";" & DR.Item("TRN_Numerobcy") & ";" & DR.Item("Knt_OdbKod")
-                                        tmpArr.Add(nn)
+                                        tmpArr.Add(DR.Item("TRN_Numerpelny") & ";" & DR.Item("TRN_Numerobcy") & ";" & DR.Item("Knt_OdbKod"))
 
 
                                     Next
@@ -918,17 +894,13 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                                     Dim MyInline As New InlineKeyboardMarkup
                                     MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Dodaj karte", "/newk=" & DriverName)}}
-                                    Dim NewKarta As InlineKeyboardMarkup = MyInline
 
 
                                     Dim MyInline2 As New InlineKeyboardMarkup
                                     MyInline2.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Wyslij kierowcy", "CallbackQuery1"), InlineButtonBuilder.SetCallbackData("Status", "CallbackQuery2")}}
 
 
-                                    Dim StartInlineMarkup As InlineKeyboardMarkup = MyInline2
-
-
-                                    MyBotDrivers.Bot.EditMessageText(New EditMessageTextArgs(tmpDate & vbCrLf & Net.WebUtility.HtmlEncode(DriverName) & vbCrLf & MyTable) With {.ChatId = cb.Message.Chat.Id, .MessageId = cb.Message.MessageId, .ParseMode = "HTML", .ReplyMarkup = StartInlineMarkup})
+                                    MyBotDrivers.Bot.EditMessageText(New EditMessageTextArgs(tmpDate & vbCrLf & Net.WebUtility.HtmlEncode(DriverName) & vbCrLf & MyTable) With {.ChatId = cb.Message.Chat.Id, .MessageId = cb.Message.MessageId, .ParseMode = "HTML", .ReplyMarkup = MyInline2})
                                 Else
 
                                     MyBotDrivers.Bot.EditMessageText(New EditMessageTextArgs(tmpDate & vbCrLf & DriverName & " - brak zamowien") With {.ChatId = cb.Message.Chat.Id, .MessageId = cb.Message.MessageId})
@@ -951,12 +923,12 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
     End Sub
 
     Private Sub BackgroundWorkerTelegram_ProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles BackgroundWorkerTelegram.ProgressChanged
-        Dim usrchat As Update() = e.UserState
-        For Each tr As GettingUpdates.Update In usrchat
+        Dim updates As Update() = e.UserState
+        For Each upd As GettingUpdates.Update In updates
 
-            Select Case tr.Type
+            Select Case upd.Type
                 Case UpdateType.Message
-                    txtTgLog.AppendText(Date.Now.ToString & " - [" & tr.Message.From.Id & "] " & tr.Message.From.Username & ": " & tr.Message.Text & vbCrLf)
+                    txtTgLog.AppendText(Date.Now.ToString & " - [" & upd.Message.From.Id & "] " & upd.Message.From.Username & ": " & upd.Message.Text & vbCrLf)
             End Select
 
         Next
@@ -1036,7 +1008,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
             Me.tmpDtTelegramDates.WriteXmlSchema(Me.FileTelegramCheckoutBuffor + "s")
 
-            Me.tmpDtTelegramDates = _xsa.DataTableFromXmlFile(Me.FileTelegramCheckoutBuffor, "tmpTelegramData")
+            Me.tmpDtTelegramDates = _sqlAddon.DataTableFromXmlFile(Me.FileTelegramCheckoutBuffor, "tmpTelegramData")
 
             DataGridViewTelegramData.DataSource = Nothing
             DataGridViewTelegramData.AlternatingRowsDefaultCellStyle.BackColor = Color.AntiqueWhite
@@ -1112,7 +1084,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
         If System.IO.File.Exists(Me.FileTelegramCarsBuffor) Then
 
             Me.tmpDtTelegramCars.WriteXmlSchema(Me.FileTelegramCarsBuffor + "s")
-            Me.tmpDtTelegramCars = _xsa.DataTableFromXmlFile(Me.FileTelegramCarsBuffor, "tmpTelegramCars")
+            Me.tmpDtTelegramCars = _sqlAddon.DataTableFromXmlFile(Me.FileTelegramCarsBuffor, "tmpTelegramCars")
 
         End If
     End Sub
@@ -1127,9 +1099,9 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
     End Function
 
     Public Shared Function CreateInLineMainMenuMarkup() As ReplyMarkup
-        Dim Wy As New Dictionary(Of String, String)
-        Wy.Add("Refresh", "test")
-        Return CreateInlineKeyboardButton(Wy, 1)
+        Dim buttons As New Dictionary(Of String, String)
+        buttons.Add("Refresh", "test")
+        Return CreateInlineKeyboardButton(buttons, 1)
     End Function
 
 
@@ -1147,15 +1119,15 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
     Public Shared Function ConvertDataTableToMarkDown(ByVal source As DataTable, ByVal AllowedColumns As List(Of String)) As StringBuilder
 
-        Dim sql As DataTable = source.Copy()
+        Dim table As DataTable = source.Copy()
 
 StartFilter:
-        For Each Column As DataColumn In sql.Columns
+        For Each Column As DataColumn In table.Columns
 
             If AllowedColumns.Contains(Column.ColumnName) Then
 
             Else
-                sql.Columns.Remove(Column.ColumnName)
+                table.Columns.Remove(Column.ColumnName)
                 GoTo StartFilter
             End If
         Next
@@ -1163,7 +1135,7 @@ StartFilter:
         Dim builder As New StringBuilder()
 
         'for each row
-        For Each row As DataRow In sql.Rows
+        For Each row As DataRow In table.Rows
 
             'for each column
             For Each field As Object In row.ItemArray
@@ -1180,15 +1152,15 @@ StartFilter:
 
     Public Shared Function ConvertDataTableToHTML(ByVal dt As DataTable, ByVal AllowedColumns As List(Of String)) As String
 
-        Dim sql As DataTable = dt.Copy()
+        Dim table As DataTable = dt.Copy()
 
 StartFilter:
-        For Each Column As DataColumn In sql.Columns
+        For Each Column As DataColumn In table.Columns
 
             If AllowedColumns.Contains(Column.ColumnName) Then
 
             Else
-                sql.Columns.Remove(Column.ColumnName)
+                table.Columns.Remove(Column.ColumnName)
                 GoTo StartFilter
             End If
         Next
@@ -1196,15 +1168,15 @@ StartFilter:
         Dim html As String = "<table>"
         'add header row
         html += "<tr>"
-        For i As Integer = 0 To sql.Columns.Count - 1
-            html += "<td>" + sql.Columns(i).ColumnName.ToString().ToString() + "</td>"
+        For i As Integer = 0 To table.Columns.Count - 1
+            html += "<td>" + table.Columns(i).ColumnName.ToString() + "</td>"
         Next
         html += "</tr>"
         'add rows
-        For i As Integer = 0 To sql.Rows.Count - 1
+        For i As Integer = 0 To table.Rows.Count - 1
             html += "<tr>"
-            For j As Integer = 0 To sql.Columns.Count - 1
-                html += "<td>" + sql.Rows(i)(j).ToString().ToString().ToString() + "</td>"
+            For j As Integer = 0 To table.Columns.Count - 1
+                html += "<td>" + table.Rows(i)(j).ToString() + "</td>"
             Next
             html += "</tr>"
         Next
@@ -1384,8 +1356,8 @@ StartFilter:
     Private Sub ButtonUstawienia_Click(sender As Object, e As EventArgs) Handles ButtonUstawienia.Click
 
 
-        Dim x As New frmSettings
-        x.ShowDialog()
+        Dim frm As New frmSettings
+        frm.ShowDialog()
 
     End Sub
 
@@ -1463,7 +1435,7 @@ StartFilter:
 
     Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
 
-        Me._xsa.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDates, "tmpTelegramData")
+        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDates, "tmpTelegramData")
 
     End Sub
 
@@ -1490,18 +1462,14 @@ StartFilter:
 
         If IsDBNull(DataGridViewTelegramUsers(e.ColumnIndex, e.RowIndex).Value) Then Exit Sub
 
-        Dim NewLineNumer As Integer = e.RowIndex
 
         Dim ItemValue As String = CType(DataGridViewTelegramUsers(e.ColumnIndex, e.RowIndex).Value, String)
         Dim ColumnName As String = DataGridViewTelegramUsers.Columns(e.ColumnIndex).Name
-        If DataGridViewTelegramUsers.Rows(e.RowIndex).IsNewRow Then
-            Dim NewLineValue As String = ""
-        End If
 
         If IsDBNull(DataGridViewTelegramUsers.Item("uid", e.RowIndex).Value) Then
-            Dim debugi As DataTable = sqlRozliczenia.querryDataTable("INSERT INTO TelegramUsers " & "(" & ColumnName & ") VALUES ('" & Replace(ItemValue, "'", "''") & "'); SELECT @@IDENTITY")
-            If debugi.Rows.Count > 0 Then
-                DataGridViewTelegramUsers.Item("uid", e.RowIndex).Value = debugi.Rows(0).Item(0).ToString
+            Dim inserted As DataTable = sqlRozliczenia.querryDataTable("INSERT INTO TelegramUsers " & "(" & ColumnName & ") VALUES ('" & Replace(ItemValue, "'", "''") & "'); SELECT @@IDENTITY")
+            If inserted.Rows.Count > 0 Then
+                DataGridViewTelegramUsers.Item("uid", e.RowIndex).Value = inserted.Rows(0).Item(0).ToString
             End If
 
         Else
