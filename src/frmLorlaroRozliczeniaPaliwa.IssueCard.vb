@@ -144,7 +144,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         e.Cancel = True
     End Sub
 
-    Private Sub dWydanieDgOptimaZamowienia_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles WydanieDgOptimaZamowienia.CellValueChanged
+    Private Sub WydanieDgOptimaZamowienia_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles WydanieDgOptimaZamowienia.CellValueChanged
         If WydanieDgOptimaZamowienia.Columns(e.ColumnIndex).Name = "select" Then
             dgOptimaZamowienia_Cell_Event(e.RowIndex)
         End If
@@ -496,7 +496,7 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 
 #End Region
 
-    Private Sub TextBoxLicznikStart_TextChanged(svender As Object, e As EventArgs) Handles TextBoxLicznikStart.TextChanged
+    Private Sub TextBoxLicznikStart_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLicznikStart.TextChanged
         ' Red only flags non-numeric input and does not block saving. On save, such text is stored
         ' as -3.
         If IsNumeric(TextBoxLicznikStart.Text) Then
@@ -617,7 +617,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     End Sub
 
     Private Sub WydanieDgPozycje_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles WydanieDgPozycje.DataError
-        Dim tmpError As String = e.Exception.Message
     End Sub
 
     Private Sub UsunCTRLDELToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UsunCTRLDELToolStripMenuItem.Click

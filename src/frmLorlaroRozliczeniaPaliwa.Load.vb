@@ -59,13 +59,12 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
         Try
             If Date.Now > WydanieDateEnd.Value Then WydanieDateEnd.Value = DataLastDayOfMonth(DateTime.Now)
         Catch ex As Exception
-            Dim s = ""
         End Try
 
         sqlOptima.DialogWaitShow()
         PrepareDictonary()
 
-        _dgvv1 = New DgvFilterManager(WydanieDgOptimaZamowienia)
+        _filterManager = New DgvFilterManager(WydanieDgOptimaZamowienia)
 
         PobierzKierowcowComboBox()
         PobierzAutaComboBox()

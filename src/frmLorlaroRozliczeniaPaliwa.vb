@@ -49,6 +49,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     ''' Declared WithEvents so the filter manager's events can be handled with Handles; assigning a
     ''' new instance moves those handlers to it.
     ''' </summary>
-    Dim WithEvents _dgvv1 As DgvFilterPopup.DgvFilterManager
+    Dim WithEvents _filterManager As DgvFilterPopup.DgvFilterManager
 
 End Class

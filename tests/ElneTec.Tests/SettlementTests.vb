@@ -465,7 +465,7 @@ Public Class SettlementTests
     Public Sub S14_ColumnFilterOnTheOrdersGrid()
         Using w = Open()
             Dim g = w.WydanieDgOptimaZamowienia
-            Dim filter = CType(w.GetType().GetProperty("_dgvv1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w), DgvFilterPopup.DgvFilterManager)
+            Dim filter = CType(w.GetType().GetProperty("_filterManager", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w), DgvFilterPopup.DgvFilterManager)
             Dim header = New DataGridViewCellMouseEventArgs(g.Columns("Attr_14").Index, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
             Raise(g, "OnColumnHeaderMouseClick", header)
             Assert.Equal({"(wszystkie)", "Jan Kowalski", "Piotr Nowak"}, filter.Popup.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
