@@ -1,6 +1,6 @@
 Imports ElneTec.Tests.BotConsole
 
-''' <summary>B1-B3, B12-B15: the bot console's own window.</summary>
+''' <summary>The bot console's own window.</summary>
 Public Class BotConsoleTests
 
     <Fact>
@@ -156,7 +156,7 @@ Public Class BotConsoleTests
     End Sub
 End Class
 
-''' <summary>B4-B11: what the drivers and the dispatcher get from the bot.</summary>
+''' <summary>What the drivers and the dispatcher get from the bot.</summary>
 Public Class BotChatTests
 
     <Fact>
@@ -343,7 +343,7 @@ Public Class BotRuleTests
     End Sub
 End Class
 
-''' <summary>B16: the console's public helpers, and the widths of BuildTelegramTable.</summary>
+''' <summary>The console's public helpers, and the widths of BuildTelegramTable.</summary>
 Public Class BotHelperTests
 
     Private Shared Function Table() As DataTable

@@ -1,6 +1,6 @@
 Imports ElneTec
 
-''' <summary>W1 and W2: the settings window and its connection dialog.</summary>
+''' <summary>The settings window and its connection dialog.</summary>
 Public Class SettingsTests
 
     Private Shared ReadOnly Settings As ElneTec.My.MySettings = ElneTec.My.MySettings.Default

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports ElneTec
 
 ''' <summary>
-''' S1-S15: the settlement window as the program opens it, against the sample databases that
+''' The settlement window as the program opens it, against the sample databases that
 ''' stubs/db.sh makes (orders RO/1..RO/4 today, RO/5 tomorrow); then the rules those jobs rest on.
 ''' A test that writes cards deletes them again.
 ''' </summary>
@@ -144,7 +144,7 @@ Public Class SettlementTests
 #End Region
 
     <Fact>
-    Public Sub S1_LoadFillsTheCombosAndOrdersAndKeepsTheDateRange()
+    Public Sub LoadFillsTheCombosAndOrdersAndKeepsTheDateRange()
         Dim w = Open()
         Try
             Assert.Equal({"Jan Kowalski", "Piotr Nowak"}, Texts(w.WydanieComboKierowcy))
@@ -170,7 +170,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S2_DriverAndIssueDateShowThatDriversOrders()
+    Public Sub DriverAndIssueDateShowThatDriversOrders()
         Using w = Open()
             w.WydanieDateEnd.Value = Date.Today.AddDays(1)
             Choose(w.WydanieComboKierowcy, "Piotr Nowak")
@@ -187,7 +187,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S3_DateRangeAndHiddenToolbarReloadTheOrders()
+    Public Sub DateRangeAndHiddenToolbarReloadTheOrders()
         Using w = Open()
             w.WydanieDateEnd.Value = Date.Today.AddDays(1)
             Assert.Equal({RO(1), RO(2), RO(3), RO(4), RO(5)}, Orders(w))
@@ -209,9 +209,9 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S4_OrderGridHeadersTicksAndSettledOrders()
+    Public Sub OrderGridHeadersTicksAndSettledOrders()
         Dim before = LastCard()
-        Query("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (@p0, 103, @p1)", NewCard("KPP/S4"), RO(3))
+        Query("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (@p0, 103, @p1)", NewCard("KPP/settled"), RO(3))
         ' the window opens on today's orders, as it kept them
         ElneTec.My.MySettings.Default.RozliczeniaPaliwaDataOd = Date.Today
         ElneTec.My.MySettings.Default.RozliczeniaPaliwaDataDo = Date.Today
@@ -247,7 +247,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S5_PreviewTabShowsTheSelectedOrdersItems()
+    Public Sub PreviewTabShowsTheSelectedOrdersItems()
         Using w = Open()
             w.TabControlWydaniePozycje.SelectedTab = w.TabPage6
             w.WydanieDgOptimaZamowienia.CurrentCell = w.WydanieDgOptimaZamowienia("TRN_Numerpelny", 1)
@@ -261,7 +261,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S6_TickedOrdersItemsLoadWithTheDifferenceAndClear()
+    Public Sub TickedOrdersItemsLoadWithTheDifferenceAndClear()
         Using w = Open()
             Choose(w.WydanieComboKierowcy, "Jan Kowalski")
             w.TextBoxLicznikStart.Text = "10000"
@@ -283,7 +283,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S7_SumAndProductChoiceRecomputeTheDifference()
+    Public Sub SumAndProductChoiceRecomputeTheDifference()
         Using w = Open()
             Choose(w.WydanieComboKierowcy, "Jan Kowalski")
             w.TextBoxLicznikStart.Text = "10000"
@@ -310,7 +310,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S8_NewCardIsInsertedAndAnulujDeletesIt()
+    Public Sub NewCardIsInsertedAndAnulujDeletesIt()
         Dim before = LastCard()
         Try
             Using w = Open()
@@ -333,7 +333,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S9_SaveWritesTheCardItsOrdersAndItems()
+    Public Sub SaveWritesTheCardItsOrdersAndItems()
         Dim before = LastCard()
         Try
             Using w = Open()
@@ -376,9 +376,9 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S10_CardListShowsRefreshesAndDeletesCards()
+    Public Sub CardListShowsRefreshesAndDeletesCards()
         Dim before = LastCard()
-        Dim first = NewCard("KPP/S10")
+        Dim first = NewCard("KPP/first")
         Query("INSERT INTO KartaPozycje (kartaId, ilosc, uwagi) VALUES (@p0, 55, 'z listy')", first)
         Query("INSERT INTO KartaZamowienie (idKarta, idOptimaZamowienie, value2) VALUES (@p0, 101, @p1)", first, RO(1))
         Try
@@ -389,7 +389,7 @@ Public Class SettlementTests
                 Assert.Equal({"z listy"}, Column(w.dgKartyWydanPozycje, "uwagi"))
                 Assert.Equal({RO(1)}, Column(w.dgKartyWydanieZamowienie, "value2"))
 
-                Dim second = NewCard("KPP/S10b")
+                Dim second = NewCard("KPP/second")
                 Assert.DoesNotContain(second, CardIds(w))
                 w.PobierzDaneToolStripMenuItem.PerformClick()
                 Assert.Contains(second, CardIds(w))
@@ -406,7 +406,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S11_CtrlDigitsFocusTheCardFields()
+    Public Sub CtrlDigitsFocusTheCardFields()
         Using w = Open()
             Dim fields As Control() = {w.WydanieDataWystawienia, w.WydanieComboKierowcy, w.WydanieComboBoxAuta, w.WydanieComboBoxNaczepa,
                 w.TextBoxLicznikStart, w.TextBoxLicznikKoniec, w.TextBoxLicznikRoznica, w.TextBoxLicznikWylanych, w.TextBoxLicznikDostawyOdZerowania}
@@ -422,8 +422,8 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S12_ReceiptsTabListsThePzDocumentsAndReceiptCards()
-        Dim id = CInt(Scalar("INSERT INTO Przyjecie (karta, kierowca) VALUES ('KPP/S12', 'Piotr Nowak') RETURNING id"))
+    Public Sub ReceiptsTabListsThePzDocumentsAndReceiptCards()
+        Dim id = CInt(Scalar("INSERT INTO Przyjecie (karta, kierowca) VALUES ('KPP/receipt', 'Piotr Nowak') RETURNING id"))
         Try
             Using w = Open()
                 w.TabControl1.SelectedTab = w.TabPage2
@@ -435,7 +435,7 @@ Public Class SettlementTests
                 Assert.Equal({"ORLEN PALIWA sp. z o.o.", "LOTOS PALIWA"}, Column(g, "TRN_Podnazwa"))
                 Assert.Equal("Dostawca", g.Columns("TRN_Podnazwa").HeaderText)
                 Assert.False(g.Columns("TrN_TrNId").Visible)
-                Assert.Contains("KPP/S12", Column(w.dgKartyPrzyjec, "karta"))
+                Assert.Contains("KPP/receipt", Column(w.dgKartyPrzyjec, "karta"))
             End Using
         Finally
             Query("DELETE FROM Przyjecie WHERE id = @p0", id)
@@ -443,7 +443,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S13_UpdateCheckHonoursNoUpgradeBin()
+    Public Sub UpdateCheckHonoursNoUpgradeBin()
         Dim marker = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NoUpgrade.bin")
         Dim leftover = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "_xenix.upgrade.file.exe")
         File.WriteAllText(marker, "")
@@ -462,7 +462,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S14_ColumnFilterOnTheOrdersGrid()
+    Public Sub ColumnFilterOnTheOrdersGrid()
         Using w = Open()
             Dim g = w.WydanieDgOptimaZamowienia
             Dim filter = CType(w.GetType().GetProperty("_filterManager", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w), DgvFilterPopup.DgvFilterManager)
@@ -481,7 +481,7 @@ Public Class SettlementTests
     End Sub
 
     <Fact>
-    Public Sub S15_ToolbarSettingsOpensTheSettingsWindow()
+    Public Sub ToolbarSettingsOpensTheSettingsWindow()
         Using w = Open()
             Key(w, Keys.Shift Or Keys.F10)
             Dim opened As Form = Nothing

@@ -1,6 +1,6 @@
 Imports System.Threading
 
-''' <summary>START-1 and START-2.</summary>
+''' <summary>The program's start: with no argument and with telegram.</summary>
 Public Class StartTests
 
     ''' <summary>Runs the program's own start with the arguments and returns the window it opened.</summary>
