@@ -85,7 +85,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 
     Private Sub PrzygotujPrzyjeciePozycje()
         InDataGridPrzyjeciaPzPoz.Columns.Clear()
-        InDataGridPrzyjeciaPzPoz.Columns.Clear()
         ' This reassigns the same field used by the issue grid, so it holds whichever table was
         ' loaded last.
         tmpDtRodzajWydania = sqlRozliczenia.querryDataTable("SELECT * FROM Wydanie")

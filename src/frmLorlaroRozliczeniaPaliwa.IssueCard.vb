@@ -351,8 +351,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     Private Function WydanieKartaNowa() As Integer
         Dim retVal As Integer = -1
 
-        Dim intVal As Integer = 0
-
         ' auto1 starts as "test" and is overwritten on save. The new id comes from SELECT
         ' @@IDENTITY, and -1 is returned when no row or no integer comes back.
         Dim sqlQuerry As String = String.Format("INSERT INTO Karta (auto1,dataKarta) VALUES ('{0}',GETDATE()); SELECT @@IDENTITY", "test")
@@ -584,7 +582,6 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
     Private Sub ComboBoxPozycja_SelectionChangeCommitted(sender As Object, e As EventArgs)
         Dim pCombo As ComboBox = CType(sender, ComboBox)
         Dim pItem As PetroItem = CType(pCombo.SelectedItem, PetroItem)
-        Dim tmpTowarNazwa As String = pItem.Text
 
         ' An item with Value1 above zero turns its quantity red, which excludes it from the
         ' difference. Items added while loading orders carry -1, so they always count.
