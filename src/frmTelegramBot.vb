@@ -44,7 +44,7 @@ Public Class frmTelegramBot
     ''' <summary>
     ''' Bufor dostaw wykreowanych przez kierowcow
     ''' </summary>
-    Dim tmpDtTelegramDates As New DataTable("tmpTelegramData")
+    Dim tmpDtTelegramDeliveries As New DataTable("tmpTelegramData")
     ''' <summary>
     ''' Bufor zdarzen dla kierowcow
     ''' </summary>
@@ -115,7 +115,7 @@ Public Class frmTelegramBot
 
     Private Sub frmTelegramBot_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
 
-        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDates, "tmpTelegramData")
+        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDeliveries, "tmpTelegramData")
         Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCarsBuffor, Me.tmpDtTelegramCars, "tmpTelegramCars")
     End Sub
 
@@ -513,7 +513,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                         End If
 
 
-                        For Each TelRow As DataRow In Me.tmpDtTelegramDates.Rows
+                        For Each TelRow As DataRow In Me.tmpDtTelegramDeliveries.Rows
                             If TelRow.Item("chatid") = UpdateRow.Message.Chat.Id Then
 
                                 If TelRow.Item("value1").ToString.Length = 0 Then
@@ -611,7 +611,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                     Dim AddressDostawy As String = ViewRow("Usr_Column4").ToString
 
 
-                                    If DataTableCheckValue(tmpDtTelegramDates, "zam", ViewRow("TRN_Numerpelny").ToString) = True Then
+                                    If DataTableCheckValue(tmpDtTelegramDeliveries, "zam", ViewRow("TRN_Numerpelny").ToString) = True Then
                                         Dim MyInline As New InlineKeyboardMarkup
                                         MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Zgłoś problem z dostawą do " & ViewRow("Knt_OdbKod").ToString, "/sendproblem=" & UpdateRow.Message.Chat.Id & "|" & DriverName & "|" & ViewRow("TRN_Numerpelny"))}}
 
@@ -773,7 +773,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                             Try
                                 Dim ZamowienieCancel As String = cb.Data.Split("=")(1)
-                                For Each TelRow As DataRow In Me.tmpDtTelegramDates.Rows
+                                For Each TelRow As DataRow In Me.tmpDtTelegramDeliveries.Rows
                                     If TelRow.Item("zam") = ZamowienieCancel Then
                                         If TelRow.Item("value1").ToString.Length > 0 And TelRow.Item("value2").ToString.Length > 0 Then
                                             MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Zamówienie " & ZamowienieCancel & " zostało już zaakceptowane nie może zostać anulowane")
@@ -795,7 +795,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                             If cb.Data.Contains("/zeromoney=") Then
                                 Try
-                                    For Each TelRow As DataRow In Me.tmpDtTelegramDates.Rows
+                                    For Each TelRow As DataRow In Me.tmpDtTelegramDeliveries.Rows
                                         If TelRow.Item("zam") = cb.Data.Split("=")(1) Then
                                             Me.Invoke(Sub() TelRow.Item("value2") = 0)
                                             MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Dziekuje... Do zobaczenia przy następnym zamówieniu...")
@@ -812,7 +812,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
                             Try
 
-                                For Each TelRow As DataRow In Me.tmpDtTelegramDates.Rows
+                                For Each TelRow As DataRow In Me.tmpDtTelegramDeliveries.Rows
                                     If TelRow.Item("chatid") = cb.From.Id Then
                                         If TelRow.Item("value1").ToString.Length = 0 Then
 
@@ -834,7 +834,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                             If cb.Data.Contains("/finish=") Then
 
 
-                                For Each TelRow As DataRow In Me.tmpDtTelegramDates.Rows
+                                For Each TelRow As DataRow In Me.tmpDtTelegramDeliveries.Rows
 
                                     If TelRow.Item("zam") = cb.Data.Split("|")(2) Then
 
@@ -845,7 +845,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 Next
 
                                 Dim NewRowT As DataRow
-                                NewRowT = Me.tmpDtTelegramDates.NewRow
+                                NewRowT = Me.tmpDtTelegramDeliveries.NewRow
                                 NewRowT.Item("chatid") = cb.Message.Chat.Id
                                 NewRowT.Item("last") = DateTime.Now
 
@@ -858,19 +858,19 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                                 NewRowT.Item("type") = "optima"
 
                                 Dim dest As String = DataTableValueGet(Me.tmpViewOptima, "TRN_Numerpelny", cb.Data.Split("|")(2), "Knt_OdbKod")
-                                Dim dest2 As String = DataTableValueGet(Me.tmpViewOptima, "TRN_Numerpelny", cb.Data.Split("|")(2), "Usr_Column8")
+                                Dim towar As String = DataTableValueGet(Me.tmpViewOptima, "TRN_Numerpelny", cb.Data.Split("|")(2), "Usr_Column8")
 
                                 NewRowT.Item("dest") = dest
                                 NewRowT.Item("address") = ""
 
                                 ' The buffer is bound to its grid: its rows are added, changed and removed on the window's thread.
-                                Me.Invoke(Sub() Me.tmpDtTelegramDates.Rows.Add(NewRowT))
+                                Me.Invoke(Sub() Me.tmpDtTelegramDeliveries.Rows.Add(NewRowT))
 
                                 Dim MyInline As New InlineKeyboardMarkup
                                 MyInline.InlineKeyboard = New InlineKeyboardButton()() {New InlineKeyboardButton() {InlineButtonBuilder.SetCallbackData("Anuluj dostawę", "/cancel=" & NewRowT.Item("zam").ToString)}}
 
 
-                                MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Ile wylałeś litrów " & vbCrLf & dest2 & vbCrLf & "u " & dest & " ? " & vbCrLf & "Wpisz teraz i wyslij wiadomość :)", replyMarkup:=MyInline)
+                                MyBotDrivers.Bot.SendMessage(cb.Message.Chat.Id, "Ile wylałeś litrów " & vbCrLf & towar & vbCrLf & "u " & dest & " ? " & vbCrLf & "Wpisz teraz i wyslij wiadomość :)", replyMarkup:=MyInline)
 
 
                                 Continue For
@@ -981,39 +981,39 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
     End Sub
 
     Private Sub TelegramPrepareSells(ByVal BindDataGird As Boolean)
-        Me.tmpDtTelegramDates = New DataTable("TelegramSells")
-        Me.tmpDtTelegramDates.Columns.Add("chatid", GetType(String))
-        Me.tmpDtTelegramDates.Columns.Add("user", GetType(String))
-        Me.tmpDtTelegramDates.Columns.Add("zam", GetType(String))
-        Me.tmpDtTelegramDates.Columns.Add("value1", GetType(Decimal))
-        Me.tmpDtTelegramDates.Columns.Add("value2", GetType(Decimal))
-        Me.tmpDtTelegramDates.Columns.Add("valid1", GetType(String))
-        Me.tmpDtTelegramDates.Columns.Add("valid2", GetType(String))
-        Me.tmpDtTelegramDates.Columns.Add("valid3", GetType(String))
+        Me.tmpDtTelegramDeliveries = New DataTable("TelegramSells")
+        Me.tmpDtTelegramDeliveries.Columns.Add("chatid", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("user", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("zam", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("value1", GetType(Decimal))
+        Me.tmpDtTelegramDeliveries.Columns.Add("value2", GetType(Decimal))
+        Me.tmpDtTelegramDeliveries.Columns.Add("valid1", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("valid2", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("valid3", GetType(String))
 
-        Me.tmpDtTelegramDates.Columns.Add("dest", GetType(String))
-        Me.tmpDtTelegramDates.Columns.Add("address", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("dest", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("address", GetType(String))
 
-        Me.tmpDtTelegramDates.Columns.Add("type", GetType(String))
+        Me.tmpDtTelegramDeliveries.Columns.Add("type", GetType(String))
 
-        Me.tmpDtTelegramDates.Columns.Add("last", GetType(Date))
+        Me.tmpDtTelegramDeliveries.Columns.Add("last", GetType(Date))
         If BindDataGird = True Then
 
             DataGridViewTelegramData.AlternatingRowsDefaultCellStyle.BackColor = Color.AntiqueWhite
             DataGridViewTelegramData.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-            DataGridViewTelegramData.DataSource = Me.tmpDtTelegramDates
+            DataGridViewTelegramData.DataSource = Me.tmpDtTelegramDeliveries
         End If
 
         If System.IO.File.Exists(Me.FileTelegramCheckoutBuffor) Then
 
-            Me.tmpDtTelegramDates.WriteXmlSchema(Me.FileTelegramCheckoutBuffor + "s")
+            Me.tmpDtTelegramDeliveries.WriteXmlSchema(Me.FileTelegramCheckoutBuffor + "s")
 
-            Me.tmpDtTelegramDates = _sqlAddon.DataTableFromXmlFile(Me.FileTelegramCheckoutBuffor, "tmpTelegramData")
+            Me.tmpDtTelegramDeliveries = _sqlAddon.DataTableFromXmlFile(Me.FileTelegramCheckoutBuffor, "tmpTelegramData")
 
             DataGridViewTelegramData.DataSource = Nothing
             DataGridViewTelegramData.AlternatingRowsDefaultCellStyle.BackColor = Color.AntiqueWhite
             DataGridViewTelegramData.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-            DataGridViewTelegramData.DataSource = Me.tmpDtTelegramDates
+            DataGridViewTelegramData.DataSource = Me.tmpDtTelegramDeliveries
         End If
 
     End Sub
@@ -1435,7 +1435,7 @@ StartFilter:
 
     Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
 
-        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDates, "tmpTelegramData")
+        Me._sqlAddon.DataTableToXmlFile(Me.FileTelegramCheckoutBuffor, Me.tmpDtTelegramDeliveries, "tmpTelegramData")
 
     End Sub
 
