@@ -268,7 +268,7 @@ Public Class BotChatTests
     End Sub
 End Class
 
-''' <summary>The rules the delivery and mileage jobs rest on.</summary>
+''' <summary>The rules that deliveries and mileage readings rest on.</summary>
 Public Class BotRuleTests
 
     <Fact>

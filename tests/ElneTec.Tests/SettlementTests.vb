@@ -4,7 +4,7 @@ Imports ElneTec
 
 ''' <summary>
 ''' The settlement window as the program opens it, against the sample databases that
-''' stubs/db.sh makes (orders RO/1..RO/4 today, RO/5 tomorrow); then the rules those jobs rest on.
+''' stubs/db.sh makes (orders RO/1..RO/4 today, RO/5 tomorrow); then the rules the window rests on.
 ''' A test that writes cards deletes them again.
 ''' </summary>
 Public Class SettlementTests
