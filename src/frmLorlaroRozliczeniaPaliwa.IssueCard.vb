@@ -69,8 +69,8 @@ Partial Public Class frmLorlaroRozliczeniaPaliwa
 #Region "Zamówienia danego kierowcy"
 
     Private Sub WydanieDgOptimaZamowienia_DataSourceChanged(sender As Object, e As EventArgs) Handles WydanieDgOptimaZamowienia.DataSourceChanged
-        Dim tmpRows As Integer = WydanieDgOptimaZamowienia.Columns.Count - 1
-        For i As Integer = 0 To tmpRows
+        Dim tmpColumns As Integer = WydanieDgOptimaZamowienia.Columns.Count - 1
+        For i As Integer = 0 To tmpColumns
 
             Dim ColumnText As String = String.Empty
 

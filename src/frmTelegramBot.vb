@@ -600,7 +600,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
                         If MsgTxt.Contains("/mycheckout") = True Then
 
 
-                            Dim DriverName As String = TelegramGetUserChatId(UpdateRow.Message.Chat.Id)
+                            Dim DriverName As String = TelegramGetUserName(UpdateRow.Message.Chat.Id)
                             Dim tmpView As New DataView(tmpViewOptima, "Attr_14 Like '%" & DriverName & "%' AND Attr_45 ='" & tmpDate & "'", "", DataViewRowState.CurrentRows)
                             Dim tmpTable As DataTable = tmpView.ToTable
 
@@ -638,7 +638,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
 
                         If MsgTxt.Contains("/mycars") = True Then
-                            Dim DriverName As String = TelegramGetUserChatId(UpdateRow.Message.Chat.Id)
+                            Dim DriverName As String = TelegramGetUserName(UpdateRow.Message.Chat.Id)
                             Dim tmpView As New DataView(tmpViewOptima, "Attr_14 Like '%" & DriverName & "%' AND Attr_45 ='" & tmpDate & "'", "", DataViewRowState.CurrentRows)
 
                             Dim allowed As New List(Of String)
@@ -1089,7 +1089,7 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
         End If
     End Sub
 
-    Private Function TelegramGetUserChatId(ByVal ChatId As String) As String
+    Private Function TelegramGetUserName(ByVal ChatId As String) As String
         For Each dr As DataRow In Me.tmpDtTelegramUsers.Rows
             If dr.Item("telegramChatId").ToString = ChatId Then
                 Return dr.Item("name")
@@ -1106,8 +1106,8 @@ ORDER BY TrN_NumerString, TrN_NumerNr, TrN_Anulowany
 
 
     Public Shared Function CreateInlineKeyboardButton(buttonList As Dictionary(Of String, String), columns As Integer) As ReplyMarkup
-        Dim buttonCount As Integer = Math.Ceiling(buttonList.Count / columns)
-        Dim arr As InlineKeyboardButton()() = New InlineKeyboardButton(buttonCount - 1)() {}
+        Dim rowCount As Integer = Math.Ceiling(buttonList.Count / columns)
+        Dim arr As InlineKeyboardButton()() = New InlineKeyboardButton(rowCount - 1)() {}
 
         For i As Integer = 0 To arr.Length - 1
             arr(i) = buttonList.Skip(i * columns).Take(columns).Select(Function(b) InlineButtonBuilder.SetCallbackData(b.Key, b.Value)).ToArray()
